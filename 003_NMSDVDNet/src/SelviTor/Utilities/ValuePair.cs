@@ -1,0 +1,35 @@
+namespace SelviTor.Utilities
+{
+    /// <summary>
+    /// Pairs a display label with a numeric value; ToString returns only the label, so list
+    /// controls show the key.
+    /// </summary>
+    public class ValuePair
+    {
+        private long _value;
+        private string _key;
+
+        public ValuePair(string sKey, long lValue)
+        {
+            _key = sKey;
+            _value = lValue;
+        }
+
+        public string Key
+        {
+            get { return _key; }
+            set { _key = value; }
+        }
+
+        public long Value
+        {
+            get { return _value; }
+            set { _value = value; }
+        }
+
+        public override string ToString()
+        {
+            return _key;
+        }
+    }
+}
