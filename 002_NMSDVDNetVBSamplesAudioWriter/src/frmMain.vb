@@ -447,7 +447,7 @@ Friend Class frmMain
 
 
         If lvwAudioTracks.SelectedItems.Count <> 0 Then
-            intTrackID = lvwAudioTracks.SelectedItems.Item(1).Index
+            intTrackID = lvwAudioTracks.SelectedItems.Item(0).Index + 1
         Else
             intTrackID = 1
         End If

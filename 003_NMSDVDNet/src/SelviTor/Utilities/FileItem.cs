@@ -16,6 +16,10 @@ namespace SelviTor.Utilities
 
         private IDataItem _dataItem;
 
+        public FileItem()
+        {
+        }
+
         public FileItem(string sImageFilePath, string sSourceFilePath, DateTime ftFileTime, long fileSize)
         {
             _sImageFilePath = sImageFilePath;

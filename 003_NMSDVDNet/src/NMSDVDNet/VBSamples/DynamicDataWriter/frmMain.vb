@@ -272,15 +272,16 @@ Friend Class frmMain
 	End Sub
 	
 	''' <summary>
-	''' InStrRev gives the 1-based position of the last "\", and Substring is 0-based, so the
-	''' backslash is skipped. For example, "C:\data\a.txt" gives position 8 and "a.txt". With no
-	''' backslash the position is 0 and the whole string is returned.
+	''' InStrRev gives the 1-based position of the last directory separator ("\" on Windows, "/"
+	''' on Linux), and Substring is 0-based, so the separator is skipped. For example,
+	''' "C:\data\a.txt" gives position 8 and "a.txt". With no separator the position is 0 and the
+	''' whole string is returned.
 	''' </summary>
 	Private Function GetLastPathItem(ByRef strPath As String) As String
 		Dim strTmp As String
 		Dim intPos As Short
 		
-		intPos = InStrRev(strPath, "\")
+		intPos = InStrRev(strPath, System.IO.Path.DirectorySeparatorChar)
 		strTmp = strPath.Substring(intPos)
 		GetLastPathItem = strTmp
 	End Function
@@ -553,7 +554,7 @@ Friend Class frmMain
         Dim blnBadFiles As Boolean = False
         Dim blnCloseFailed As Boolean = False
         mbCancelWrite = False
-        Dim objFile As FileItems
+        Dim objFile As FileItem
         Dim mstrError As String = ""
         Dim mstrCloseError As String = ""
         Dim mstrBadFiles As String = ""
@@ -619,7 +620,7 @@ Friend Class frmMain
         End If
     End Sub
 
-    Private Function WriteDynamicFile(ByRef objFile As FileItems) As Boolean
+    Private Function WriteDynamicFile(ByRef objFile As FileItem) As Boolean
         ' The created item is kept on the FileItems for the data and close calls. Nothing means
         ' creation failed.
         objFile.DataItem = mobjDataImage.CreateDataFile(objFile.ImageFilePath, objFile.FileTime)
@@ -644,7 +645,7 @@ Friend Class frmMain
     ''' 1808. A zero-length file skips the loop but is still created and closed. The length is
     ''' re-read here, not taken from the queued FileSize.
     ''' </summary>
-    Private Function WriteDynamicFileData(ByRef objFile As FileItems) As Boolean
+    Private Function WriteDynamicFileData(ByRef objFile As FileItem) As Boolean
         Dim bytes(4096) As Byte
         Dim objBinReader As System.IO.BinaryReader
         Dim objFileStream As System.IO.FileStream
@@ -696,9 +697,9 @@ Friend Class frmMain
 
 	
 	Private Sub AddDynamicFileItem(ByRef strSourcePath As String, ByRef strImagePath As String)
-		Dim objFile As FileItems
+		Dim objFile As FileItem
 		
-		objFile = New FileItems
+		objFile = New FileItem
 		
 		' Size and time are captured when queued, and they drive the totals and the free-space
 		' check.
@@ -715,7 +716,7 @@ Friend Class frmMain
 		mlngTotalFileCount = mlngTotalFileCount + 1
 	End Sub
 	
-	Private Sub AddDynmaicFileToListView(ByRef objFile As FileItems)
+	Private Sub AddDynmaicFileToListView(ByRef objFile As FileItem)
 		Dim objItem As ListViewItem
 		objItem = lvwItems.Items.Add(objFile.ImageFilePath, 1)
 		objItem.SubItems.Add(String.Format("{0:0,0.00} KB", objFile.FileSize / 1024))

@@ -1,5 +1,5 @@
 Namespace NMSDVDNet.VBSamples.DynamicDataWriter
-Module modGlobals
+Public Module modGlobals
 
     ''' <summary>
     ''' Divides by 1048576 (1024 * 1024), so MB here is a binary megabyte. For example, 1572864

@@ -1,5 +1,5 @@
 Namespace NMSDVDNet.VBSamples.DataWriter
-Partial Friend Class frmBoot
+Partial Public Class frmBoot
 #Region "Windows Form Designer generated code "
 	Protected Overloads Overrides Sub Dispose(ByVal Disposing As Boolean)
 		If Disposing AndAlso components IsNot Nothing Then

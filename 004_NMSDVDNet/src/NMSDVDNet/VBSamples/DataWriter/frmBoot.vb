@@ -5,7 +5,7 @@ Imports System.Windows.Forms
 Imports SelviTor.NMSDVDNet
 
 Namespace NMSDVDNet.VBSamples.DataWriter
-Partial Friend Class frmBoot
+Partial Public Class frmBoot
 	Inherits System.Windows.Forms.Form
 	' objects that are passed in...
     Private mobjDataImage As IDataImage
@@ -19,7 +19,7 @@ Partial Friend Class frmBoot
 	''' LoadCombos inserts items on every call, so call this once per form instance or the combos
 	''' get duplicate entries. Show is modeless and returns at once.
 	''' </summary>
-	Public Sub ShowBootOptions(ByRef objDataImage As IDataImage, ByRef frmParent As Form)
+	Public Sub ShowBootOptions(ByVal objDataImage As IDataImage, ByVal frmParent As Form)
 		'sets the move mobjDataImage;
 		
 		mobjDataImage = objDataImage

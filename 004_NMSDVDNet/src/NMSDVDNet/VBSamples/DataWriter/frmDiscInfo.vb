@@ -6,7 +6,7 @@ Namespace NMSDVDNet.VBSamples.DataWriter
 ''' Read-only dialog that lists one drive's disc status, space figures and its session and track
 ''' tree.
 ''' </summary>
-Friend Class frmDiscInfo
+Public Class frmDiscInfo
     Inherits System.Windows.Forms.Form
 
     Dim mobjDevice As SelviTor.NMSDVDNet.IDevice
@@ -29,7 +29,7 @@ Friend Class frmDiscInfo
     ''' Fills every field before the form is shown. objDevice and frmParent must both be
     ''' non-Nothing.
     ''' </summary>
-    Public Sub ShowDiscInfo(ByRef objDevice As SelviTor.NMSDVDNet.IDevice, ByRef frmParent As System.Windows.Forms.Form)
+    Public Sub ShowDiscInfo(ByVal objDevice As SelviTor.NMSDVDNet.IDevice, ByVal frmParent As System.Windows.Forms.Form)
 
         mobjDevice = objDevice
 

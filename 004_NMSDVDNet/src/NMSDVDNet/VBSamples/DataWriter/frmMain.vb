@@ -1039,9 +1039,10 @@ ErrProcess:
 	
 	Private Function GetLastPathItem( ByRef strPath As String) As String
 		' InStrRev returns a 1-based position, which works as a 0-based Substring start just past
-		' the backslash. Example: "C:\x\a.txt" gives 5 and then "a.txt". With no backslash the
-		' result is 0, and the whole string is returned. "D:\" gives an empty name.
-		Dim shtPos As Short = InStrRev(strPath, "\")
+		' the directory separator ("\" on Windows, "/" on Linux). Example: "C:\x\a.txt" gives 5
+		' and then "a.txt". With no separator the result is 0, and the whole string is returned.
+		' "D:\" gives an empty name.
+		Dim shtPos As Short = InStrRev(strPath, System.IO.Path.DirectorySeparatorChar)
 		Dim strRet As String = strPath.Substring(shtPos)
 		Return strRet
 	End Function

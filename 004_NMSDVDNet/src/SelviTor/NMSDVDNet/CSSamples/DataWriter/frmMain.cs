@@ -666,6 +666,7 @@ namespace SelviTor.NMSDVDNet.CSSamples.DataWriter
 			this.txtVolumeID.Name = "txtVolumeID";
 			this.txtVolumeID.Size = new System.Drawing.Size(189, 20);
 			this.txtVolumeID.TabIndex = 141;
+			this.txtVolumeID.TextChanged += new System.EventHandler(this.txtVolumeID_TextChanged);
 			// 
 			// lblVolumeType
 			// 
