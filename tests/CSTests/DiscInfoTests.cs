@@ -71,7 +71,7 @@ namespace CSTests
         }
 
         [Fact]
-        public void EjectHidesTheDiscUntilTheTrayCloses()
+        public void EjectHidesTheDiscUntilTheTrayClosesThenExit()
         {
             Ui.NewDrives();
             using (var form = Ui.Show(new frmMain()))
@@ -82,6 +82,8 @@ namespace CSTests
                 Ui.Call(form, "mnuDeviceCloseTray_Click");
                 Ui.Call(form, "btnRefresh_Click");
                 Assert.Equal("CD-R/W", Label(form, "lblValueMediaType"));
+                Ui.Call(form, "mnuFileExit_Click");
+                Assert.False(form.Visible);
             }
         }
 

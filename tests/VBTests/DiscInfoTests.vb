@@ -58,7 +58,7 @@ Public Class DiscInfoTests
     End Sub
 
     <Fact>
-    Public Sub EjectHidesTheDiscUntilTheTrayCloses()
+    Public Sub EjectHidesTheDiscUntilTheTrayClosesThenExit()
         Ui.NewDrives()
         Using form As Form = Ui.Show(FormType, Program)
             Ui.Call(form, "mnuDeviceEject_Click")
@@ -67,6 +67,8 @@ Public Class DiscInfoTests
             Ui.Call(form, "mnuDeviceCloseTray_Click")
             Ui.Call(form, "cmdRefresh_Click")
             Assert.Equal("CD-R/W", Ui.Text(form, "lblValueMediaType"))
+            Ui.Call(form, "mnuFileExit_Click")
+            Assert.False(form.Visible)
         End Using
     End Sub
 
