@@ -307,8 +307,7 @@ namespace SelviTor.NMSDVDNet
                 {
                     BuildDirectoryMember member = e.Folder ? (BuildDirectoryMember)builder.AddDirectory(e.Path)
                         : e.Imported ? builder.AddFile(e.Path, sources.Keep(sources.Open(e))) : builder.AddFile(e.Path, e.Source);
-                    if (fileDates)
-                        member.CreationTime = e.Time.ToUniversalTime();
+                    member.CreationTime = fileDates ? e.Time.ToUniversalTime() : DateTime.UtcNow;
                     e.IsoPath = "";
                     for (BuildDirectoryMember m = member; m.Parent != null && m.Parent != m; m = m.Parent)
                         e.IsoPath = "\\" + (joliet ? m.Name : m.ShortName).Split(';')[0] + e.IsoPath;

@@ -534,6 +534,7 @@ namespace SelviTor.NMSDVDNet.CSSamples.DataWriter
 			this.chkUseFileDates.TabIndex = 27;
 			this.chkUseFileDates.Text = "Use File Dates";
 			this.chkUseFileDates.UseVisualStyleBackColor = false;
+			this.chkUseFileDates.CheckedChanged += new System.EventHandler(this.chkUseFileDates_CheckedChanged);
 			// 
 			// chkUseMode2XA
 			// 
@@ -716,6 +717,7 @@ namespace SelviTor.NMSDVDNet.CSSamples.DataWriter
 			this.lvwImageFiles.View = System.Windows.Forms.View.Details;
 			this.lvwImageFiles.DragEnter += new System.Windows.Forms.DragEventHandler(this.lvwImageFiles_DragEnter);
 			this.lvwImageFiles.DragDrop += new System.Windows.Forms.DragEventHandler(this.lvwImageFiles_DragDrop);
+			this.lvwImageFiles.AfterLabelEdit += new System.Windows.Forms.LabelEditEventHandler(this.lvwImageFiles_AfterLabelEdit);
 			// 
 			// chFilename
 			// 
@@ -753,6 +755,8 @@ namespace SelviTor.NMSDVDNet.CSSamples.DataWriter
 			this.tvwFolders.Size = new System.Drawing.Size(181, 200);
 			this.tvwFolders.TabIndex = 23;
 			this.tvwFolders.DragDrop += new System.Windows.Forms.DragEventHandler(this.tvwFolders_DragDrop);
+			this.tvwFolders.LabelEdit = true;
+			this.tvwFolders.AfterLabelEdit += new System.Windows.Forms.NodeLabelEditEventHandler(this.tvwFolders_AfterLabelEdit);
 			this.tvwFolders.AfterSelect += new System.Windows.Forms.TreeViewEventHandler(this.tvwFolders_AfterSelect);
 			this.tvwFolders.DragEnter += new System.Windows.Forms.DragEventHandler(this.tvwFolders_DragEnter);
 			this.tvwFolders.MouseDown += new System.Windows.Forms.MouseEventHandler(this.tvwFolders_MouseDown);
@@ -1026,8 +1030,13 @@ namespace SelviTor.NMSDVDNet.CSSamples.DataWriter
 			}
 		}
 		
+		/// <summary>
+		/// A renamed folder's node, and each node below it, takes its new image path as Tag.
+		/// </summary>
 		private void OnItemImagePathChangedHandler(System.Object sender, FileLayout_DataItemEventArgs e)
 		{
+			TreeNode node = e.dataItem.IsFolder() ? FindTreeItem(tvwFolders.Nodes[0], e.dataItem.GetPreviousImagePath()) : null;
+			if (node != null) node.Tag = e.dataItem.GetImagePath();
 		}
 		
 		/// <summary>
@@ -1041,7 +1050,7 @@ namespace SelviTor.NMSDVDNet.CSSamples.DataWriter
 				TreeNode node = FindTreeItem(tvwFolders.Nodes[0], e.dataItem.GetImagePath());
 				if (node != null) 
 				{
-					tvwFolders.Nodes.Remove(node);
+					node.Remove();
 				}
 			}
 		}
@@ -1867,6 +1876,40 @@ namespace SelviTor.NMSDVDNet.CSSamples.DataWriter
 				// null over empty space, and UpdateImage then falls back to the root.
 				tvwFolders.SelectedNode = tvwFolders.GetNodeAt(e.X, e.Y);
 			}
+		}
+
+		private void chkUseFileDates_CheckedChanged(object sender, System.EventArgs e)
+		{
+			_dataImage.UseFileDates = chkUseFileDates.Checked;
+		}
+
+		/// <summary>
+		/// A null label is a cancelled edit. A refused rename keeps the old name; the reload gives
+		/// each row its new image path as Tag.
+		/// </summary>
+		private void lvwImageFiles_AfterLabelEdit(object sender, System.Windows.Forms.LabelEditEventArgs e)
+		{
+			if (e.Label == null) return;
+			if (!_fileLayout.RenameFile(lvwImageFiles.Items[e.Item].Tag.ToString(), e.Label))
+			{
+				e.CancelEdit = true;
+				MessageBox.Show("File could not be renamed.");
+			}
+			UpdateImage();
+		}
+
+		/// <summary>
+		/// The root node shows the volume ID (txtVolumeID) and is not a folder that can be renamed.
+		/// </summary>
+		private void tvwFolders_AfterLabelEdit(object sender, System.Windows.Forms.NodeLabelEditEventArgs e)
+		{
+			if (e.Label == null) return;
+			if (e.Node.Tag.ToString() == "\\" || !_fileLayout.RenameFolder(e.Node.Tag.ToString(), e.Label))
+			{
+				e.CancelEdit = true;
+				MessageBox.Show("Folder could not be renamed.");
+			}
+			UpdateImage();
 		}
 
 		private void txtVolumeID_TextChanged(object sender, System.EventArgs e)
