@@ -300,7 +300,7 @@ Friend Class frmMain
 
         ' Buffer protection is offered only when the device supports it and the form is being
         ' enabled.
-        If mobjDevice.IsFeatureSupported(IDevice.eFeatures.eFeatureBufferProtect) And blnEnable Then
+        If mobjDevice IsNot Nothing AndAlso mobjDevice.IsFeatureSupported(IDevice.eFeatures.eFeatureBufferProtect) And blnEnable Then
             chkUseBufferProtect.Enabled = True
         Else
             chkUseBufferProtect.Enabled = False
