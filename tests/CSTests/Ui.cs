@@ -146,5 +146,25 @@ namespace CSTests
             Pump(() => Messages.Any(m => m.Contains(text)), ms);
             Assert.Contains(Messages, m => m.Contains(text));
         }
+
+        /// <summary>Answers the next file or folder dialog (Mono's) with this path, as a user types or picks it and clicks OK.</summary>
+        public static void Choose(string path)
+        {
+            DialogSteps.Add(dlg =>
+            {
+                object owner = Get(dlg, "owner");
+                if (owner is FolderBrowserDialog)
+                {
+                    ((FolderBrowserDialog)owner).SelectedPath = path;
+                    Get<Button>(owner, "okButton").PerformClick();
+                }
+                else
+                {
+                    Get<ComboBox>(owner, "fileNameComboBox").Text = path;
+                    Get<Button>(owner, "openSaveButton").PerformClick();
+                }
+                return true;
+            });
+        }
     }
 }

@@ -123,4 +123,19 @@ Public Module Ui
         Dim blocks As Long = (New FileInfo(Path.Combine(dir, name)).Length + 2047) \ 2048
         IO.File.AppendAllText(list, String.Format("{0} {1} data {2} {3} {4}" & vbLf, lines.Count + 1, session, lba, blocks, name))
     End Sub
+
+    ''' <summary>Answers the next file or folder dialog (Mono's) with this path, as a user types or picks it and clicks OK.</summary>
+    Public Sub Choose(path As String)
+        DialogSteps.Add(Function(dlg)
+                            Dim owner As Object = [Get](dlg, "owner")
+                            If TypeOf owner Is FolderBrowserDialog Then
+                                CType(owner, FolderBrowserDialog).SelectedPath = path
+                                CType([Get](owner, "okButton"), Button).PerformClick()
+                            Else
+                                CType([Get](owner, "fileNameComboBox"), ComboBox).Text = path
+                                CType([Get](owner, "openSaveButton"), Button).PerformClick()
+                            End If
+                            Return True
+                        End Function)
+    End Sub
 End Module

@@ -34,11 +34,12 @@ Friend Class frmMain
 
 	''' <summary>
 	''' Needs mobjDataImage and mobjDevice to be set first. The erase handlers attach to whichever
-	''' device is selected at this moment.
+	''' device is selected at this moment; with no writer there is no device to attach them to.
 	''' </summary>
 	Private Sub AssignDelegateHandlers()
 		mobjDataImage.FileLayout_OnItemAddedEvent = AddressOf OnItemAddedHandler
 		mobjDataImage.FileLayout_OnLayoutResetEvent = AddressOf OnLayoutResetHandler
+		If mobjDevice Is Nothing Then Exit Sub
 		mobjDevice.OnEraseStatusEvent = AddressOf OnEraseStatusHandler
 		mobjDevice.OnEraseErrorEvent = AddressOf OnEraseErrorHandler
 	End Sub

@@ -539,6 +539,8 @@ namespace SelviTor.NMSDVDNet.CSSamples.DynamicDataWriter
 				System.Delegate.Combine(_dataImage.FileLayout_OnLayoutResetEvent, new FileLayout_OnLayoutResetEventHandler(this.OnLayoutResetHandler));
 			_dataImage.FileLayout_OnItemAddedEvent = (FileLayout_OnItemAddedEventHandler)
 				System.Delegate.Combine(_dataImage.FileLayout_OnItemAddedEvent, new FileLayout_OnItemAddedEventHandler(this.OnItemAddedHandler));
+			// With no writer there is no device for the erase handlers.
+			if (_device == null) return;
 			_device.OnEraseStatusEvent = (OnEraseStatusEventHandler)
 				System.Delegate.Combine(_device.OnEraseStatusEvent, new OnEraseStatusEventHandler(OnEraseStatusHandler));
 			_device.OnEraseErrorEvent = (OnEraseErrorEventHandler)
@@ -616,8 +618,7 @@ namespace SelviTor.NMSDVDNet.CSSamples.DynamicDataWriter
 				//The device enters the reset mode at the beginning of the operation
 				case OnEraseStatusEventArgs.eEraseStatusCode.ePerforming:
 					sbrStatus.Panels[0].Text = "Erasing Disc...Please Wait!!";
-					// ProgressBar.Value throws ArgumentOutOfRangeException when set outside
-					// Minimum..Maximum.
+					// mnuDeviceErase sets the 0..100 range of the progress values.
 					prgTotal.Value = e.progress;
 					// Controls stay disabled until eCompleted or eFailed re-enables them.
 					EnableControls(false);
@@ -1233,6 +1234,8 @@ namespace SelviTor.NMSDVDNet.CSSamples.DynamicDataWriter
 			//NOTE: be sure to introspect the device with Refresh, after the operation completes in order to ensure the latest data is harvested.
 
 			//We passed in true for the return immediately argument, so we can watch the ProgressBar
+			// A write leaves its file count as the range, and Value throws outside the range.
+			prgTotal.Maximum = 100;
 			if (! _device.EraseDisc(true, _device.GetMaxWriteSpeed()))
 			{
 				//The engine would not initiate the erase process
