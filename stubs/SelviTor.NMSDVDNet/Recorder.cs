@@ -33,6 +33,8 @@ namespace SelviTor.NMSDVDNet
         public IDiscInfo.eMediaType Media = IDiscInfo.eMediaType.None;
         public bool TrayOpen;
         public bool Finalized;
+        /// <summary>The disc's size in blocks when recorder.txt sets one (e.g. an 8 cm disc), else 0.</summary>
+        public uint Blocks;
         public List<TrackRecord> Tracks = new List<TrackRecord>();
 
         public static string Root
@@ -105,6 +107,7 @@ namespace SelviTor.NMSDVDNet
             Media = values.TryGetValue("media", out v) ? ParseMedia(v) : IDiscInfo.eMediaType.None;
             TrayOpen = values.TryGetValue("tray", out v) && v.Equals("open", StringComparison.OrdinalIgnoreCase);
             Finalized = values.TryGetValue("finalized", out v) && bool.Parse(v);
+            Blocks = values.TryGetValue("blocks", out v) ? uint.Parse(v, CultureInfo.InvariantCulture) : 0;
 
             Tracks = new List<TrackRecord>();
             string list = Path.Combine(Folder, "tracks.txt");
@@ -139,7 +142,7 @@ namespace SelviTor.NMSDVDNet
                 "media=" + MediaName(Media),
                 "tray=" + (TrayOpen ? "open" : "closed"),
                 "finalized=" + Finalized.ToString().ToLowerInvariant()
-            });
+            }.Concat(Blocks > 0 ? new[] { "blocks=" + Blocks } : new string[0]));
             var lines = new List<string> { "# number session audio|data startLBA blocks file" };
             lines.AddRange(Tracks.Select(t => string.Format(CultureInfo.InvariantCulture, "{0} {1} {2} {3} {4} {5}",
                 t.Number, t.Session, t.Audio ? "audio" : "data", t.StartLba, t.Blocks, t.File)));
@@ -209,8 +212,8 @@ namespace SelviTor.NMSDVDNet
         {
             get
             {
-                if (!HasDisc)
-                    return 0;
+                if (!HasDisc || Blocks > 0)
+                    return HasDisc ? Blocks : 0;
                 switch (Media)
                 {
                     case IDiscInfo.eMediaType.DVDR_DL: case IDiscInfo.eMediaType.DVD_PLUS_R_DL:

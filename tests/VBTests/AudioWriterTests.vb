@@ -185,11 +185,12 @@ Public Class AudioWriterTests
 
     <Theory>
     <InlineData(False, "Please insert a blank disc before continuing!")>
-    <InlineData(True, "Free Space on the loaded disc is 74:00:00" & vbNewLine & "This audio image requires 75:00:00 of Free Space!")>
+    <InlineData(True, "Free Space on the loaded disc is 00:01:00" & vbNewLine & "This audio image requires 00:02:00 of Free Space!")>
     Public Sub WriteIsRefused(tooLarge As Boolean, message As String)
         Using form As Form = Start()
             If tooLarge Then
-                Drop(form, Wav(4500, 1000, 8))
+                Ui.SetRecorder(mRoot, "1", "finalized", "false" & vbLf & "blocks=75")
+                Drop(form, Wav(2, 8000, 8))
             Else
                 Drop(form, Wav(0.4))
                 Ui.SetRecorder(mRoot, "1", "finalized", "true")
