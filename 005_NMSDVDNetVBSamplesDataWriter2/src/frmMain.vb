@@ -415,7 +415,8 @@ Friend Class frmMain
 		LoadDeviceCombo()
 		
 		' This must run after LoadDeviceCombo. Selecting the first drive there is what assigns
-		' mobjDevice, and the erase handlers below are hooked on that object.
+		' mobjDevice, and the erase handlers below are hooked on that object (a drive selected
+		' later is hooked in cboDevices_SelectedIndexChanged).
 		AssignDelegateHandlers()
 		'Optionally load an Image here....
 		
@@ -629,6 +630,8 @@ ErrHandler:
 		
 		objvpDevice = cboDevices.Items(cboDevices.SelectedIndex)
 		mobjDevice = mobjDVDEngine.GetDevice(CShort(objvpDevice.Value))
+		' Each drive has its own erase events, so the newly selected one gets the handlers too.
+		AssignDelegateHandlers()
 		UpdateFreeSpace()
 		LoadWriteSpeedCombo()
 		' Switching drives re-runs the import for the new drive while the box stays checked.

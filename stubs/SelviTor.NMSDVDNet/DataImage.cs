@@ -302,12 +302,14 @@ namespace SelviTor.NMSDVDNet
             using (var sources = new Sources())
             {
                 string id = volumeId ?? "";
+                DateTime now = DateTime.UtcNow;
                 var builder = new CDBuilder { UseJoliet = joliet, VolumeIdentifier = id.Length > 32 ? id.Substring(0, 32) : id };
                 foreach (Entry e in entries)
                 {
                     BuildDirectoryMember member = e.Folder ? (BuildDirectoryMember)builder.AddDirectory(e.Path)
                         : e.Imported ? builder.AddFile(e.Path, sources.Keep(sources.Open(e))) : builder.AddFile(e.Path, e.Source);
-                    member.CreationTime = fileDates ? e.Time.ToUniversalTime() : DateTime.UtcNow;
+                    // Without file dates every item carries the build time (a file added by path would keep its own).
+                    member.CreationTime = fileDates ? e.Time.ToUniversalTime() : now;
                     e.IsoPath = "";
                     for (BuildDirectoryMember m = member; m.Parent != null && m.Parent != m; m = m.Parent)
                         e.IsoPath = "\\" + (joliet ? m.Name : m.ShortName).Split(';')[0] + e.IsoPath;

@@ -279,10 +279,9 @@ Friend Class frmMain
 			If eventArgs.dataItem.IsFolder Then
 				Dim oItem As System.Windows.Forms.TreeNode = FindTreeItem(tvwFolders.Nodes(0), eventArgs.dataItem.GetImagePath)
 				If Not IsNothing(oItem) Then
-					' TreeNodeCollection.Remove detaches the node from whatever parent it has,
-					' with its children, so calling it on the root collection works for nested
-					' folders too.
-					tvwFolders.Nodes.Remove(oItem)
+					' TreeNode.Remove detaches the node, with its children, from whatever parent
+					' it has (Mono's root collection Remove only finds top-level nodes).
+					oItem.Remove()
 				End If
 			End If
 		End If
