@@ -342,7 +342,8 @@ Friend Class frmMain
 		Dim intPos As Short
 		
 		' InStrRev gives the 1-based position of the last directory separator ("\" on Windows, "/"
-		' on Linux), which as a 0-based Substring start skips the separator itself. "C:\Data\a.txt" gives 8, so the result is "a.txt". "C:\"
+		' on Linux), which as a 0-based Substring start skips the separator itself.
+		' "C:\Data\a.txt" gives 8, so the result is "a.txt". "C:\"
 		' gives 3, so the result is "" and the image item becomes "\". With no backslash it gives
 		' 0, so the whole string comes back.
 		intPos = CShort(InStrRev(strPath, System.IO.Path.DirectorySeparatorChar))

@@ -52,22 +52,6 @@ namespace CSTests
         static string Rows(frmMain form) { return string.Join(",", List(form).Items.Cast<ListViewItem>().Select(i => i.Text + " " + i.SubItems[1].Text)); }
         static string Panel(frmMain form, int n) { return Ui.Get<StatusBar>(form, "sbrStatus").Panels[n].Text; }
 
-        /// <summary>Picks this path in the next file or folder dialog (Mono's dialog form) and confirms it.</summary>
-        static void Pick(string path)
-        {
-            Ui.DialogSteps.Add(dlg =>
-            {
-                object owner = Ui.Get(dlg, "owner");
-                var folders = owner as FolderBrowserDialog;
-                if (folders != null)
-                    folders.SelectedPath = path;
-                else
-                    Ui.Get<ComboBox>(owner, "fileNameComboBox").Text = path;
-                Ui.Get<Button>(owner, folders != null ? "okButton" : "openSaveButton").PerformClick();
-                return true;
-            });
-        }
-
         static CDReader Iso(string file) { return new CDReader(new MemoryStream(File.ReadAllBytes(file)), true); }
 
         [Fact]
@@ -181,7 +165,7 @@ namespace CSTests
                 Drop(form, "lvwImageFiles", Src("a.txt"));
                 Ui.Get<TextBox>(form, "txtVolumeID").Text = "SAVED";
                 form.chkUseFileDates.Checked = dates;
-                Pick(Src("out.iso"));
+                Ui.Choose(Src("out.iso"));
                 Ui.Call(form, "mnuFileSaveImageAsISO_Click");
                 Ui.WaitMessage("Write Complete!");
                 using (CDReader iso = Iso(Src("out.iso")))
@@ -200,7 +184,7 @@ namespace CSTests
                 var builder = new CDBuilder { VolumeIdentifier = "FROMISO" };
                 builder.AddFile("x.txt", new byte[100]);
                 builder.Build(Src("in.iso"));
-                Pick(Src("in.iso"));
+                Ui.Choose(Src("in.iso"));
                 Ui.Call(form, "mnuFileWriteDiscFromISO_Click");
                 Ui.WaitMessage("Write Complete!");
                 Assert.Equal(File.ReadAllBytes(Src("in.iso")), File.ReadAllBytes(Track(1)));
@@ -214,7 +198,7 @@ namespace CSTests
         {
             using (var form = Start(file))
             {
-                Pick(Src("VIDEO_TS"));
+                Ui.Choose(Src("VIDEO_TS"));
                 Ui.Call(form, "mnuFileAddVideoLayout_Click");
                 Assert.Equal(message, string.Join("", Ui.Messages));
                 Assert.Equal(message == "" ? 1 : 0, Tree(form).Nodes[0].Nodes.Count);
@@ -235,7 +219,7 @@ namespace CSTests
                 Ui.Call(boot, "cmdOK_Click");
                 Assert.Equal(new[] { message }, Ui.Messages);
                 Assert.False(boot.Visible);
-                Pick(Src("boot.iso"));
+                Ui.Choose(Src("boot.iso"));
                 Ui.Call(form, "mnuFileSaveImageAsISO_Click");
                 Ui.WaitMessage("Write Complete!");
                 using (CDReader iso = Iso(Src("boot.iso")))
