@@ -45,10 +45,7 @@ namespace CSTests
         [Fact]
         public void NoWriterListsNothing()
         {
-            string root = Ui.NewDrives();
-            new SelviTor.NMSDVDNet.DVDEngine().Initialize(false);
-            Directory.Delete(Path.Combine(root, "1"), true);
-            Directory.Delete(Path.Combine(root, "2"), true);
+            Ui.ReaderOnly();
             using (var form = Ui.Show(new frmMain()))
                 Assert.Empty(Ui.Get<ComboBox>(form, "cboDevices").Items);
         }

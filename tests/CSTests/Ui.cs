@@ -112,6 +112,16 @@ namespace CSTests
             }
         }
 
+        /// <summary>Like NewDrives, but the folder holds only the reader: no writer at all.</summary>
+        public static string ReaderOnly()
+        {
+            string root = NewDrives();
+            new SelviTor.NMSDVDNet.DVDEngine().Initialize(false);
+            Directory.Delete(Path.Combine(root, "1"), true);
+            Directory.Delete(Path.Combine(root, "2"), true);
+            return root;
+        }
+
         /// <summary>Sets a line of a recorder's recorder.txt, e.g. ("1", "media", "CD-R").</summary>
         public static void SetRecorder(string root, string folder, string key, string value)
         {

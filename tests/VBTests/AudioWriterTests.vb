@@ -88,10 +88,7 @@ Public Class AudioWriterTests
 
     <Fact>
     Public Sub NoWriterIsRefusedAndTheWindowStillCloses()
-        mRoot = Ui.NewDrives()
-        Call New SelviTor.NMSDVDNet.DVDEngine().Initialize(False)
-        Directory.Delete(Path.Combine(mRoot, "1"), True)
-        Directory.Delete(Path.Combine(mRoot, "2"), True)
+        mRoot = Ui.ReaderOnly()
         Using form As Form = Ui.Show(FormType, Program)
             Ui.WaitMessage("There are no compatible devices reported.")
             Ui.Call(form, "mnuFileExit_Click")

@@ -32,10 +32,7 @@ Public Class DiscInfoTests
 
     <Fact>
     Public Sub NoWriterIsRefused()
-        Dim root As String = Ui.NewDrives()
-        Call New SelviTor.NMSDVDNet.DVDEngine().Initialize(False)
-        Directory.Delete(Path.Combine(root, "1"), True)
-        Directory.Delete(Path.Combine(root, "2"), True)
+        Ui.ReaderOnly()
         Using form As Form = Ui.Show(FormType, Program)
             Ui.WaitMessage("There are no compatible devices reported.")
         End Using

@@ -98,6 +98,15 @@ Public Module Ui
         Assert.Contains(Messages, Function(m) m.Contains(text))
     End Sub
 
+    ''' <summary>Like NewDrives, but the folder holds only the reader: no writer at all.</summary>
+    Public Function ReaderOnly() As String
+        Dim root As String = NewDrives()
+        Call New SelviTor.NMSDVDNet.DVDEngine().Initialize(False)
+        Directory.Delete(Path.Combine(root, "1"), True)
+        Directory.Delete(Path.Combine(root, "2"), True)
+        Return root
+    End Function
+
     ''' <summary>Sets a line of a recorder's recorder.txt, e.g. ("1", "media", "CD-R").</summary>
     Public Sub SetRecorder(root As String, folder As String, key As String, value As String)
         Dim file As String = Path.Combine(root, folder, "recorder.txt")
