@@ -22,6 +22,7 @@ namespace CSTests
         /// <summary>Steps run on a modal dialog, each until it returns true.</summary>
         public static readonly List<Func<Form, bool>> DialogSteps = new List<Func<Form, bool>>();
         static Timer _watch;
+        static System.Threading.Thread _watchThread;
         static bool _inStep;
 
         /// <summary>Gives the test its own recorder folder; the engine creates the default recorders there.</summary>
@@ -32,14 +33,24 @@ namespace CSTests
             Messages.Clear();
             Answers.Clear();
             DialogSteps.Clear();
-            if (_watch == null)
+            // Mono's file dialogs fall back to the Desktop folder and stop when it is missing, and
+            // fail once their recently-used list is left with stray text after a shorter rewrite.
+            Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory));
+            File.Delete(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), ".recently-used"));
+            // A forms timer ticks on the thread that made it, and tests may run on another thread.
+            if (_watchThread != System.Threading.Thread.CurrentThread)
             {
+                _watchThread = System.Threading.Thread.CurrentThread;
+                if (_watch != null)
+                    _watch.Tick -= Tick;
                 _watch = new Timer { Interval = 20 };
-                _watch.Tick += (s, e) => CloseMessageBoxes();
+                _watch.Tick += Tick;
                 _watch.Start();
             }
             return root;
         }
+
+        static void Tick(object sender, EventArgs e) { CloseMessageBoxes(); }
 
         static void CloseMessageBoxes()
         {

@@ -12,6 +12,7 @@ Public Module Ui
     Public ReadOnly DialogSteps As New List(Of Func(Of Form, Boolean))
     Private WithEvents mWatch As Timer
     Private mInStep As Boolean
+    Private mWatchThread As Threading.Thread
 
     ''' <summary>Gives the test its own recorder folder; the engine creates the default recorders there.</summary>
     Public Function NewDrives() As String
@@ -20,7 +21,13 @@ Public Module Ui
         Messages.Clear()
         Answers.Clear()
         DialogSteps.Clear()
-        If mWatch Is Nothing Then
+        ' Mono's file dialogs fall back to the Desktop folder and stop when it is missing, and
+        ' fail once their recently-used list is left with stray text after a shorter rewrite.
+        Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory))
+        IO.File.Delete(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), ".recently-used"))
+        ' A forms timer ticks on the thread that made it, and tests may run on another thread.
+        If mWatchThread IsNot Threading.Thread.CurrentThread Then
+            mWatchThread = Threading.Thread.CurrentThread
             mWatch = New Timer With {.Interval = 20}
             mWatch.Start()
         End If
