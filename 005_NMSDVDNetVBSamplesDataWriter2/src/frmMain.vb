@@ -21,6 +21,7 @@ Friend Class frmMain
 		mobjDataImage.FileLayout_OnItemAddedEvent = AddressOf OnItemAddedHandler
 		mobjDataImage.FileLayout_OnLayoutResetEvent = AddressOf OnLayoutResetHandler
 		'Documented Events for Device
+		If mobjDevice Is Nothing Then Exit Sub
 		mobjDevice.OnEraseStatusEvent = AddressOf OnEraseStatusHandler
 		mobjDevice.OnEraseErrorEvent = AddressOf OnEraseErrorHandler
 	End Sub

@@ -78,7 +78,7 @@ namespace CSTests
                 Assert.Equal("Docs|Sub", docs.Text + "|" + docs.Nodes[0].Text);
                 Tree(form).SelectedNode = docs;
                 Drop(form, "lvwImageFiles", Src("a.txt"));
-                Assert.Equal("b.txt 0.00 KB,a.txt 0.00 KB", Rows(form));
+                Assert.Equal("b.txt 0.02 KB,a.txt 0.01 KB", Rows(form));
                 Assert.Equal("Files: 3|Directories: 2", Panel(form, 1) + "|" + Panel(form, 2));
                 Ui.Get<TextBox>(form, "txtVolumeID").Text = "MyDisc";
                 Assert.Equal("MyDisc", Tree(form).Nodes[0].Text);
@@ -86,9 +86,9 @@ namespace CSTests
                 Rename(Ui.Get(List(form), "item_control"), List(form).Items[1].BeginEdit, "z.txt");
                 Rename(Tree(form), docs.BeginEdit, "Papers");
                 Assert.Equal(@"Papers|\Papers|\Papers\Sub", docs.Text + "|" + docs.Tag + "|" + docs.Nodes[0].Tag);
-                Assert.Equal("b.txt 0.00 KB,z.txt 0.00 KB", Rows(form));
+                Assert.Equal("b.txt 0.02 KB,z.txt 0.01 KB", Rows(form));
                 Tree(form).SelectedNode = docs.Nodes[0];
-                Assert.Equal("c.txt 0.00 KB", Rows(form));
+                Assert.Equal("c.txt 0.02 KB", Rows(form));
                 Rename(Tree(form), Tree(form).Nodes[0].BeginEdit, "Root");
                 Assert.Equal("MyDisc", Tree(form).Nodes[0].Text);
                 Assert.Equal(new[] { "Folder could not be renamed." }, Ui.Messages);
@@ -201,7 +201,7 @@ namespace CSTests
                 Ui.Choose(Src("VIDEO_TS"));
                 Ui.Call(form, "mnuFileAddVideoLayout_Click");
                 Assert.Equal(message, string.Join("", Ui.Messages));
-                Assert.Equal(message == "" ? 1 : 0, Tree(form).Nodes[0].Nodes.Count);
+                Assert.Equal(message == "" ? "1|Files: 1|Directories: 1" : "0|Files: 0|Directories: 0", Tree(form).Nodes[0].Nodes.Count + "|" + Panel(form, 1) + "|" + Panel(form, 2));
             }
         }
 
@@ -229,19 +229,19 @@ namespace CSTests
 
         [Theory]
         [InlineData(DialogResult.Yes, "a.txt 4.00 KB")]
-        [InlineData(DialogResult.No, "a.txt 0.00 KB")]
+        [InlineData(DialogResult.No, "a.txt 0.01 KB")]
         public void ImportLastSessionAndReplaceAnImportedFile(DialogResult answer, string row)
         {
             using (var form = Start())
             {
                 Ui.AddDataSession(_root, "1", 1, "a.txt", "b.txt");
                 Ui.Call(form, "mnuFileImportLastSession_Click");
-                Assert.Equal("a.txt 0.00 KB,b.txt 0.00 KB|SESSION1", Rows(form) + "|" + Ui.Get<TextBox>(form, "txtVolumeID").Text);
+                Assert.Equal("a.txt 0.01 KB,b.txt 0.01 KB|SESSION1", Rows(form) + "|" + Ui.Get<TextBox>(form, "txtVolumeID").Text);
                 File.WriteAllBytes(Src("a.txt"), new byte[4096]);
                 Ui.Answers.Enqueue(answer);
                 Drop(form, "lvwImageFiles", Src("a.txt"));
                 Assert.StartsWith(@"Imported file from the last session on this disc: " + "\n" + @"\a.txt", Ui.Messages.Single());
-                Assert.Equal(row + ",b.txt 0.00 KB", Rows(form));
+                Assert.Equal(row + ",b.txt 0.01 KB", Rows(form));
             }
         }
 
@@ -289,7 +289,7 @@ namespace CSTests
 
         [Theory]
         [InlineData("none", 0, "Please Insert Writable Media before continuing!")]
-        [InlineData("CD-RW", 700L << 20, "Free Space on the loaded disc is  650.00 MB!This data image requires  700.00 MB of Free Space!")]
+        [InlineData("CD-RW", 700L << 20, "Free Space on the loaded disc is  650.39 MB!This data image requires  700.05 MB of Free Space!")]
         public void WriteIsRefused(string media, long size, string message)
         {
             using (var form = Start())

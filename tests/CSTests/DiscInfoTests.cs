@@ -35,10 +35,10 @@ namespace CSTests
                 Assert.Equal("CD-R/W", Label(form, "lblValueMediaType"));
                 Assert.Equal("Yes", Label(form, "lblValueIsOpen"));
                 Assert.Equal("0", Label(form, "lblValueSessions"));
-                Assert.Equal("650.00 MB", Label(form, "lblValuePhysicalFreeSpace"));
+                Assert.Equal("650.39 MB", Label(form, "lblValuePhysicalFreeSpace"));
                 combo.SelectedIndex = 1;
                 Assert.Equal("DVD+R/W", Label(form, "lblValueMediaType"));
-                Assert.Equal("4,482.00 MB", Label(form, "lblValueLogicalCapacity"));
+                Assert.Equal("4,482.63 MB", Label(form, "lblValueLogicalCapacity"));
             }
         }
 

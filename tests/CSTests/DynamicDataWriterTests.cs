@@ -73,10 +73,10 @@ namespace CSTests
                 Assert.Contains("Version", form.Text);
                 Assert.Equal(new[] { "Virtual CD-RW Recorder", "Virtual DVD+RW Recorder" }, devices.Items.Cast<object>().Select(i => i.ToString()));
                 Assert.Equal(new[] { "8.0x", "16.0x", "24.0x", "48.0x" }, speeds.Items.Cast<object>().Select(i => i.ToString()));
-                Assert.Equal("Data Image Size: 0.00 MB|Files: 0|Free Space: 650.00 MB", Status(form));
+                Assert.Equal("Data Image Size: 0.00 MB|Files: 0|Free Space: 650.39 MB", Status(form));
                 devices.SelectedIndex = 1;
                 Assert.Equal("4.0x", speeds.Text);
-                Assert.EndsWith("|Free Space: 4,482.00 MB", Status(form));
+                Assert.EndsWith("|Free Space: 4,482.63 MB", Status(form));
             }
         }
 
@@ -98,11 +98,11 @@ namespace CSTests
             using (var form = Ui.Show(new frmMain()))
             {
                 AddFile(form, NewFile(root, "x.bin", 10000));
-                Assert.Equal(new[] { "\\x.bin 9.00 KB" }, Rows(form));
+                Assert.Equal(new[] { "\\x.bin 9.77 KB" }, Rows(form));
                 Ui.Choose(Path.Combine(root + "-src", "Docs"));
                 Ui.Call(form, "btnAddFolder_Click");
-                Assert.Equal(new[] { "\\Docs\\a.txt 1.00 KB", "\\Docs\\b.txt 1.00 KB", "\\x.bin 9.00 KB" }, Rows(form).OrderBy(r => r, System.StringComparer.Ordinal));
-                Assert.Equal("Data Image Size: 0.00 MB|Files: 3|Free Space: 650.00 MB", Status(form));
+                Assert.Equal(new[] { "\\Docs\\a.txt 1.50 KB", "\\Docs\\b.txt 1.50 KB", "\\x.bin 9.77 KB" }, Rows(form).OrderBy(r => r, System.StringComparer.Ordinal));
+                Assert.Equal("Data Image Size: 0.01 MB|Files: 3|Free Space: 650.39 MB", Status(form));
             }
         }
 
@@ -120,7 +120,7 @@ namespace CSTests
                 Ui.Call(form, "mnuDeviceCloseTray_Click");
                 import.Checked = false;
                 import.Checked = true;
-                Assert.Equal(new[] { "\\a.txt 0.00 KB", "\\b.txt 0.00 KB" }, Rows(form));
+                Assert.Equal(new[] { "\\a.txt 0.01 KB", "\\b.txt 0.01 KB" }, Rows(form));
                 Assert.Equal("SESSION1", Ui.Get<TextBox>(form, "txtVolumeID").Text);
                 Assert.Empty(Ui.Messages);
             }
@@ -195,6 +195,21 @@ namespace CSTests
         }
 
         [Fact]
+        public void FailedCreateShowsTheWriteError()
+        {
+            string root = Ui.NewDrives();
+            using (var form = Ui.Show(new frmMain()))
+            {
+                // The imported last session holds a folder where the queued file is to go.
+                Ui.AddDataSession(root, "1", 1, @"x.bin\a.txt");
+                Ui.Get<CheckBox>(form, "chkImportLast").Checked = true;
+                AddFile(form, NewFile(root, "x.bin", 100));
+                Ui.Call(form, "btnWriteDisc_Click");
+                Assert.EndsWith("The file cannot be created at this image path\nPath: %\\x.bin", Ui.Messages.Single());
+            }
+        }
+
+        [Fact]
         public void ClearResetsTheLayout()
         {
             string root = Ui.NewDrives();
@@ -231,6 +246,26 @@ namespace CSTests
                 Assert.False(File.Exists(Path.Combine(root, "1", "track01.iso")));
                 Ui.Call(form, "mnuFileExit_Click");
                 Assert.False(form.Visible);
+            }
+        }
+
+        [Fact]
+        public void EraseOnTheSecondWriterShowsItsProgressOnceAfterReselection()
+        {
+            string root = Ui.NewDrives();
+            using (var form = Ui.Show(new frmMain()))
+            {
+                Ui.AddDataSession(root, "2", 1, "a.txt");
+                var devices = Ui.Get<ComboBox>(form, "cboDevices");
+                devices.SelectedIndex = 1;
+                devices.SelectedIndex = 0;
+                devices.SelectedIndex = 1;
+                Ui.Call(form, "mnuDeviceErase");
+                Ui.WaitMessage("Erase Completed!!!");
+                Assert.Equal(100, Ui.Get<ProgressBar>(form, "prgTotal").Value);
+                Ui.Pump(() => Ui.Messages.Count > 1, 1000);
+                Assert.Equal(new[] { "Erase Completed!!!" }, Ui.Messages);
+                Assert.False(File.Exists(Path.Combine(root, "2", "track01.iso")));
             }
         }
 

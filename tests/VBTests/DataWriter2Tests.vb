@@ -84,6 +84,16 @@ Public Class DataWriter2Tests
     End Sub
 
     <Fact>
+    Public Sub NoWriterIsRefusedAndExitStillCloses()
+        Ui.ReaderOnly()
+        Using form As Form = Ui.Show("NMSDVDNet.VBSamples.DataWriter2.frmMain", "DataWriter2VB")
+            Ui.WaitMessage("There are no compatible devices reported.")
+            Ui.Call(form, "mnuFileExit_Click")
+            Assert.False(form.Visible)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ExitIsRefusedWhileWritingAndCancelStopsTheWrite()
         Using form As Form = Open()
             AddFileAndFolder(form)

@@ -219,6 +219,19 @@ Public Class DynamicDataWriterTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub EraseOnTheSecondWriterShowsItsProgress()
+        Dim root As String = Ui.NewDrives()
+        Using form As Form = Ui.Show(FormType, Program)
+            Ui.AddDataSession(root, "2", 1, "a.txt")
+            CType(Ui.Get(form, "cboDevices"), ComboBox).SelectedIndex = 1
+            Ui.Call(form, "mnuDeviceErase_Click")
+            Ui.WaitMessage("Erase Completed!!!")
+            Assert.Equal(100, CType(Ui.Get(form, "prgTotalProgress"), ProgressBar).Value)
+            Assert.False(IO.File.Exists(Path.Combine(root, "2", "track01.iso")))
+        End Using
+    End Sub
+
     <Theory>
     <InlineData("media", "none", "No Media Loaded.")>
     <InlineData("media", "CD-R", "The current media is not re-writable.")>

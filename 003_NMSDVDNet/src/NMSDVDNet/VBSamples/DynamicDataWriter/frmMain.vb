@@ -33,8 +33,9 @@ Friend Class frmMain
     Dim mbCancelWrite As Boolean
 
 	''' <summary>
-	''' Needs mobjDataImage and mobjDevice to be set first. The erase handlers attach to whichever
-	''' device is selected at this moment; with no writer there is no device to attach them to.
+	''' Needs mobjDataImage and mobjDevice to be set first. The erase handlers attach to the
+	''' selected device; cboDevices_SelectedIndexChanged calls this again for each newly selected
+	''' one. With no writer there is no device to attach them to.
 	''' </summary>
 	Private Sub AssignDelegateHandlers()
 		mobjDataImage.FileLayout_OnItemAddedEvent = AddressOf OnItemAddedHandler
@@ -516,6 +517,8 @@ Friend Class frmMain
 
         du = cboDevices.Items(cboDevices.SelectedIndex)
         mobjDevice = mobjDVDEngine.GetDevice(du.Value)
+        ' Each drive has its own erase events, so the newly selected one gets the handlers too.
+        AssignDelegateHandlers()
 
         UpdateFreeSpace()
         LoadWriteSpeedCombo()

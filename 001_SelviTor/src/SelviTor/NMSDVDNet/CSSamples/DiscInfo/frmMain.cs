@@ -647,7 +647,7 @@ namespace SelviTor.NMSDVDNet.CSSamples.DiscInfo
 			nBytes *= 2048;
 
 			//Convert to Megabytes
-			string szBuffer = string.Format( "{0:N2} MB", nBytes / (1024 * 1024) ); 
+			string szBuffer = string.Format( "{0:N2} MB", nBytes / (1024.0 * 1024) ); 
 			
 			return szBuffer;
 		}

@@ -539,12 +539,7 @@ namespace SelviTor.NMSDVDNet.CSSamples.DynamicDataWriter
 				System.Delegate.Combine(_dataImage.FileLayout_OnLayoutResetEvent, new FileLayout_OnLayoutResetEventHandler(this.OnLayoutResetHandler));
 			_dataImage.FileLayout_OnItemAddedEvent = (FileLayout_OnItemAddedEventHandler)
 				System.Delegate.Combine(_dataImage.FileLayout_OnItemAddedEvent, new FileLayout_OnItemAddedEventHandler(this.OnItemAddedHandler));
-			// With no writer there is no device for the erase handlers.
-			if (_device == null) return;
-			_device.OnEraseStatusEvent = (OnEraseStatusEventHandler)
-				System.Delegate.Combine(_device.OnEraseStatusEvent, new OnEraseStatusEventHandler(OnEraseStatusHandler));
-			_device.OnEraseErrorEvent = (OnEraseErrorEventHandler)
-				System.Delegate.Combine(_device.OnEraseErrorEvent, new OnEraseErrorEventHandler(OnEraseErrorHandler));
+			// The erase handlers are hooked on each selected device in cboDevices_SelectedIndexChanged.
 		}
 
 		private void OnItemAddedHandler(System.Object sender, FileLayout_DataItemEventArgs e)
@@ -574,7 +569,7 @@ namespace SelviTor.NMSDVDNet.CSSamples.DynamicDataWriter
 				lvItem = new System.Windows.Forms.ListViewItem(sImagePath, 3);
 				// Same size format as AddDynmaicFileToListView, so imported and queued items look
 				// alike.
-				lvItem.SubItems.Add(String.Format("{0:###,###,##0.00} KB", e.dataItem.GetFileSize() / 1024));
+				lvItem.SubItems.Add(String.Format("{0:###,###,##0.00} KB", e.dataItem.GetFileSize() / 1024.0));
 				lvItem.SubItems.Add(Convert.ToDateTime(e.dataItem.GetFileTime()).ToString());
 				lvwImageFiles.Items.Add(lvItem);
 			}
@@ -763,9 +758,9 @@ namespace SelviTor.NMSDVDNet.CSSamples.DynamicDataWriter
 		{
 			//Call after new files are added or removed from a capsule
 			//Estimation of the data size for the CD/DVD burn
-			sbrStatus.Panels[0].Text = string.Format("Data Image Size: {0:N2} MB", _totalFileSize / 1048576) ;
-			// _totalFileSize is a ulong, so dividing by 1048576 truncates to whole megabytes
-			// before formatting. For example, 1,572,864 bytes shows as "1.00 MB".
+			sbrStatus.Panels[0].Text = string.Format("Data Image Size: {0:N2} MB", _totalFileSize / 1048576.0) ;
+			// _totalFileSize is a ulong, so it is divided by 1048576.0 to keep the fraction of a
+			// megabyte. For example, 1,572,864 bytes shows as "1.50 MB".
 			sbrStatus.Panels[1].Text = "Files: " + _totalFileCount.ToString();
 		}
 
@@ -786,10 +781,10 @@ namespace SelviTor.NMSDVDNet.CSSamples.DynamicDataWriter
 			ulong ulBytes;
 			ulBytes = (ulong)lBlocks;
 			// Each block counts as 2048 bytes. For example, 1000 blocks give 2,048,000 bytes,
-			// which shows as "1.00 MB" after the integer division below.
+			// which shows as "1.95 MB" after the division below.
 			ulBytes *= 2048;
 			string sDes;
-			sDes = string.Format("{0:N2} MB", ulBytes / 1048576);    //divde by a megabyte to find the over all size
+			sDes = string.Format("{0:N2} MB", ulBytes / 1048576.0);    //divde by a megabyte to find the over all size
 			return sDes;
 		}
 
@@ -893,7 +888,7 @@ namespace SelviTor.NMSDVDNet.CSSamples.DynamicDataWriter
 			if (ulFreeSpace < _totalFileSize)
 			{
 				string sMessage = String.Format("Free Space on the loaded disc is  {0:N2} MB!" +
-					"This data image requires  {1:N2} MB of Free Space!", ulFreeSpace / 1048576, _totalFileSize / 1048576);
+					"This data image requires  {1:N2} MB of Free Space!", ulFreeSpace / 1048576.0, _totalFileSize / 1048576.0);
 
 				MessageBox.Show(sMessage);
 				return false;
@@ -1061,6 +1056,12 @@ namespace SelviTor.NMSDVDNet.CSSamples.DynamicDataWriter
 			// The combo holds the engine's device index, stored by LoadDeviceCombo, not the combo
 			// position. Non-writers are skipped there, so the two can differ.
 			_device = _dvdEngine.GetDevice((short)item.Value);
+			// Each drive has its own erase events, so the newly selected one gets the handlers.
+			// They are removed first, so a drive selected again runs each handler only once.
+			_device.OnEraseStatusEvent -= OnEraseStatusHandler;
+			_device.OnEraseStatusEvent += OnEraseStatusHandler;
+			_device.OnEraseErrorEvent -= OnEraseErrorHandler;
+			_device.OnEraseErrorEvent += OnEraseErrorHandler;
 
 			//action: update the free space of the media inserted
 			UpdateFreeSpace();
@@ -1375,7 +1376,7 @@ namespace SelviTor.NMSDVDNet.CSSamples.DynamicDataWriter
 
 			// Returning false here makes WriteDisc stop the loop and report the image's last write
 			// error.
-			if (fileItem == null) return false;
+			if (fileItem.DataItem == null) return false;
 
 			//write out the data...this is where we actually read the source file's data from the disk
 			if (! WriteDynamicFileData(fileItem)) return false;
@@ -1474,7 +1475,7 @@ namespace SelviTor.NMSDVDNet.CSSamples.DynamicDataWriter
 			System.Windows.Forms.ListViewItem lv;
 			lv = lvwImageFiles.Items.Add(fileItem.ImageFilePath, 3);
 			// Shown in kilobytes, computed by dividing the byte size by 1024.
-			lv.SubItems.Add(String.Format("{0:###,###,##0.00} KB", fileItem.FileSize / 1024));
+			lv.SubItems.Add(String.Format("{0:###,###,##0.00} KB", fileItem.FileSize / 1024.0));
 			lv.SubItems.Add(fileItem.FileTime.ToString());
 		}
 	}

@@ -1024,7 +1024,7 @@ namespace SelviTor.NMSDVDNet.CSSamples.DataWriter
 				ListViewItem item = new ListViewItem(e.dataItem.GetImageName(), 3);
 				item.Tag = e.dataItem.GetImagePath();
 				// The size is shown in kilobytes, for example 2048 bytes as "2.00 KB".
-				item.SubItems.Add(string.Format("{0:###,###,##0.00} KB", e.dataItem.GetFileSize() / 1024));
+				item.SubItems.Add(string.Format("{0:###,###,##0.00} KB", e.dataItem.GetFileSize() / 1024.0));
 				item.SubItems.Add(Convert.ToDateTime(e.dataItem.GetFileTime()).ToString());
 				lvwImageFiles.Items.Add(item);
 			}
@@ -1297,7 +1297,7 @@ namespace SelviTor.NMSDVDNet.CSSamples.DataWriter
 			ulong lSize;
 			lSize = _dataImage.GetImageSizeBytes();
 			// 1048576 is 1024 × 1024 bytes per MB.
-			StatusBarPanel1.Text = string.Format("Data Image Size: {0:N2} MB", lSize / 1048576);
+			StatusBarPanel1.Text = string.Format("Data Image Size: {0:N2} MB", lSize / 1048576.0);
 			StatusBarPanel2.Text = "Files: " + _fileLayout.GetFileCount().ToString();
 			StatusBarPanel3.Text = "Directories: " + _fileLayout.GetFolderCount().ToString();
 		}
@@ -1428,7 +1428,7 @@ namespace SelviTor.NMSDVDNet.CSSamples.DataWriter
 			if (ulFree < ulRequired) 
 			{
 				string sMsg = string.Format("Free Space on the loaded disc is  {0:N2} MB!"+
-					"This data image requires  {1:N2} MB of Free Space!", ulFree/1024/1024, ulRequired/1024/1024);
+					"This data image requires  {1:N2} MB of Free Space!", ulFree/1024.0/1024, ulRequired/1024.0/1024);
 				MessageBox.Show(sMsg);
 				return false;
 			}
@@ -1641,6 +1641,7 @@ namespace SelviTor.NMSDVDNet.CSSamples.DataWriter
 				string sMsg = string.Format("Error Adding DVD-Video Image({0}).", _dataImage.GetDVDLayoutError().ToString());
 				MessageBox.Show(sMsg);
 			}
+			RecalcImageSize();
 		}
 
 		private void mnuDeviceDiscInfo_Click(object sender, System.EventArgs e)
