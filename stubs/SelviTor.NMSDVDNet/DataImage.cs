@@ -322,6 +322,17 @@ namespace SelviTor.NMSDVDNet
                 }
                 builder.Build(output);
             }
+            if (boot != null)
+                using (var iso = new FileStream(output, FileMode.Open, FileAccess.ReadWrite))
+                {
+                    // SetBootImage takes no sector count: El Torito's boot record (sector 17) holds the
+                    // catalog's sector at 0x47; the initial entry (the catalog's second) holds the count at 6.
+                    var sector = new byte[4];
+                    iso.Position = 17 * 2048 + 0x47;
+                    iso.Read(sector, 0, 4);
+                    iso.Position = BitConverter.ToUInt32(sector, 0) * 2048L + 32 + 6;
+                    iso.Write(BitConverter.GetBytes(boot.SectorCount), 0, 2);
+                }
         }
     }
 
@@ -418,7 +429,7 @@ namespace SelviTor.NMSDVDNet
                 Device = dev, IsoIn = isoIn, SaveTo = saveTo == null ? null : FileLayout.Native(saveTo), Entries = isoIn == null ? Snapshot() : new List<Entry>(),
                 Test = TestMode && dev != null, Close = CloseDisc, Verify = VerifyData && isoIn == null, Joliet = Joliet,
                 VolumeId = GetVolumeInfo().VolumeID, FileDates = UseFileDates,
-                Boot = _bootable ? new BootOptions { BootFilePath = _boot.BootFilePath, LoadSegmentWord = _boot.LoadSegmentWord, MediaTypeEmulation = _boot.MediaTypeEmulation } : null
+                Boot = _bootable ? new BootOptions { BootFilePath = _boot.BootFilePath, LoadSegmentWord = _boot.LoadSegmentWord, SectorCount = _boot.SectorCount, MediaTypeEmulation = _boot.MediaTypeEmulation } : null
             };
             _running = true;
             _cancel = false;

@@ -218,6 +218,7 @@ Public Class DataWriterTests
             Ui.Call(form, "mnuFileBootOptions_Click")
             Dim boot As Form = Application.OpenForms.Cast(Of Form)().Last(Function(f) f.Name = "frmBoot")
             CType(Ui.Get(boot, "txtBootImageFile"), TextBox).Text = bootFile
+            CType(Ui.Get(boot, "txtSectors"), TextBox).Text = "8"
             Check(boot, "chkEnableBootable").Checked = True
             Ui.Call(boot, "cmdOK_Click")
             Assert.Equal({message}, Ui.Messages)
@@ -227,6 +228,13 @@ Public Class DataWriterTests
             Ui.WaitMessage("Write Complete!")
             Using stream As FileStream = File.OpenRead(iso), reader As New DiscUtils.Iso9660.CDReader(stream, True)
                 Assert.Equal(bootFileExists, reader.HasBootImage)
+                If bootFileExists Then
+                    ' The boot catalog's sector is at 0x47 of the boot record (sector 17); its initial entry's sector count at 32 + 6.
+                    Dim field(3) As Byte
+                    stream.Position = 17 * 2048 + &H47 : stream.Read(field, 0, 4)
+                    stream.Position = BitConverter.ToUInt32(field, 0) * 2048L + 38 : stream.Read(field, 0, 2)
+                    Assert.Equal(8US, BitConverter.ToUInt16(field, 0))
+                End If
             End Using
         End Using
     End Sub
