@@ -43,11 +43,16 @@ namespace CSTests
         }
 
         [Fact]
-        public void NoWriterListsNothing()
+        public void NoWriterListsNothingAndTheDeviceCommandsDoNothing()
         {
             Ui.ReaderOnly();
             using (var form = Ui.Show(new frmMain()))
+            {
                 Assert.Empty(Ui.Get<ComboBox>(form, "cboDevices").Items);
+                foreach (string command in new[] { "btnRefresh_Click", "mnuDeviceEject_Click", "mnuDeviceCloseTray_Click", "mnuDeviceErase_Click" })
+                    Ui.Call(form, command);
+                Assert.Empty(Ui.Messages);
+            }
         }
 
         [Fact]
@@ -101,12 +106,16 @@ namespace CSTests
             });
         }
 
-        [Fact]
-        public void EraseEmptiesTheDisc()
+        [Theory]
+        [InlineData(null)]
+        [InlineData("CDRW_ZCAV_WritePortable")]
+        public void EraseEmptiesTheDisc(string onlyFeature)
         {
             string root = Ui.NewDrives();
             using (var form = Ui.Show(new frmMain()))
             {
+                if (onlyFeature != null)
+                    Ui.SetRecorder(root, "1", "features", onlyFeature);
                 Ui.AddDataSession(root, "1", 1, "a.txt");
                 EraseInDialog(true);
                 Ui.Call(form, "mnuDeviceErase_Click");

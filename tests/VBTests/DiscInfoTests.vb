@@ -31,10 +31,14 @@ Public Class DiscInfoTests
     End Sub
 
     <Fact>
-    Public Sub NoWriterIsRefused()
+    Public Sub NoWriterIsRefusedAndTheDeviceCommandsDoNothing()
         Ui.ReaderOnly()
         Using form As Form = Ui.Show(FormType, Program)
             Ui.WaitMessage("There are no compatible devices reported.")
+            For Each command As String In {"cmdRefresh_Click", "mnuDeviceEject_Click", "mnuDeviceCloseTray_Click", "mnuDeviceErase_Click"}
+                Ui.Call(form, command)
+            Next
+            Assert.Equal(1, Ui.Messages.Count)
         End Using
     End Sub
 

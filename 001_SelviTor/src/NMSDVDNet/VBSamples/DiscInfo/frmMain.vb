@@ -7,8 +7,8 @@ Friend Class frmMain
 
 	Dim mblnLoadingform As Boolean
 	''' <summary>
-	''' Set only when a combo entry is selected. With no writers listed it stays Nothing, and the
-	''' device menu actions need it.
+	''' Set only when a combo entry is selected. With no writers listed it stays Nothing, and
+	''' Refresh and the device menu actions then do nothing.
 	''' </summary>
 	Dim mobjDevice As IDevice
 	Dim mobjDVDEngine As DVDEngine
@@ -55,6 +55,7 @@ Friend Class frmMain
         Dim u32Ret As UInteger = 0
         Dim u64Ret As ULong = 0
 		
+		If mobjDevice Is Nothing Then Exit Sub
 		' Refresh runs first so the disc info and block counts below are read after it.
 		mobjDevice.Refresh(True)
 		objDiscInfo = mobjDevice.GetDiscInfo
@@ -70,10 +71,9 @@ Friend Class frmMain
 			Case IDiscInfo.eDiscStatus.NMS_DISC_STATUS_COMPLETE
 				lblValueDiscStatus.Text = "Completed Disc."
 				
-			' An append-only disc leaves the status label holding whatever text it had before,
-			' from an earlier disc or "N/A".
 			Case IDiscInfo.eDiscStatus.NMS_DISC_STATUS_APPEND_ONLY
 				'Open Session
+				lblValueDiscStatus.Text = "Open Session."
 				
 			Case Else
 				lblValueDiscStatus.Text = "Unknown Status."
@@ -333,6 +333,7 @@ Friend Class frmMain
 		Dim ScrObjDevice As IDevice
 		
 		ScrObjDevice = mobjDevice
+		If ScrObjDevice Is Nothing Then Exit Sub
 		
 		ScrObjDevice.Load(True)
 		
@@ -347,6 +348,7 @@ Friend Class frmMain
 		Dim ScrObjDevice As IDevice
 		
 		ScrObjDevice = mobjDevice
+		If ScrObjDevice Is Nothing Then Exit Sub
 		
 		ScrObjDevice.Eject(True)
 		
@@ -358,6 +360,7 @@ Friend Class frmMain
 	
 	Public Sub mnuDeviceErase_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuDeviceErase.Click
 		
+		If mobjDevice Is Nothing Then Exit Sub
 		frmErase.ShowErase(mobjDevice)
 		
 	End Sub

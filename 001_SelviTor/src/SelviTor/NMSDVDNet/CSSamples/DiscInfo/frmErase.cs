@@ -172,7 +172,7 @@ namespace SelviTor.NMSDVDNet.CSSamples.DiscInfo
                 if( this._device.IsFeatureSupported(IDevice.eFeatures.CDRW_CAV_WritePortable ) &&  mtype == IDiscInfo.eMediaType.CDRW )
                     bOK = true;
 
-                if( this._device.IsFeatureSupported(IDevice.eFeatures.CDRW_ZCAV_WritePortable) &&  mtype == IDiscInfo.eMediaType.CDR )
+                if( this._device.IsFeatureSupported(IDevice.eFeatures.CDRW_ZCAV_WritePortable) &&  mtype == IDiscInfo.eMediaType.CDRW )
                     bOK = true;
 
                 if( this._device.IsFeatureSupported(IDevice.eFeatures.DVDMinusRW_WritePortable) &&  mtype == IDiscInfo.eMediaType.DVDMinusRW )

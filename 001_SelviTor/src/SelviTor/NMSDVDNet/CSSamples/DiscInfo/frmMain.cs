@@ -919,16 +919,19 @@ namespace SelviTor.NMSDVDNet.CSSamples.DiscInfo
 		/// </summary>
 		void mnuDeviceEject_Click( object sender, System.EventArgs e ) 
 		{
+			if ( m_Device == null ) return;
 			m_Device.Eject( true );
 		}
 
 		void mnuDeviceCloseTray_Click( object sender, System.EventArgs e ) 
 		{
+			if ( m_Device == null ) return;
 			m_Device.Load( true );
 		}
 
 		void mnuDeviceErase_Click( object sender, System.EventArgs e ) 
 		{
+			if ( m_Device == null ) return;
 			// The dialog works on the currently selected device and is disposed once it closes.
 			using ( frmErase dlg = new frmErase( m_DVDEngine, m_Device ) )
 			{
@@ -943,6 +946,8 @@ namespace SelviTor.NMSDVDNet.CSSamples.DiscInfo
 
 		void btnRefresh_Click( object sender, System.EventArgs e ) 
 		{
+			// With no writer listed no device was ever selected.
+			if ( m_Device == null ) return;
 			PopulateDiscInfo();
 		}
 
