@@ -266,11 +266,11 @@ Friend Class frmMain
         Dim objImageSizeMSF As New MSF
         Dim objFreeSpaceMSF As New MSF
 
-        'Load free space
-        mobjDevice.Refresh(False)
+        'Load free space (none without a writer)
+        If mobjDevice IsNot Nothing Then mobjDevice.Refresh(False)
 
         objImageSizeMSF.Set(mobjAudioImage.GetImageSizeBlocks)
-        objFreeSpaceMSF.Set(mobjDevice.GetFreeSpaceBlocks(False))
+        If mobjDevice IsNot Nothing Then objFreeSpaceMSF.Set(mobjDevice.GetFreeSpaceBlocks(False))
 
         sbrStatus.Panels.Item(0).Text = mobjAudioImage.GetTrackCount & " Audio Tracks"
         sbrStatus.Panels.Item(1).Text = objImageSizeMSF.GetMSFString & " of " & objFreeSpaceMSF.GetMSFString & " Used"
@@ -288,11 +288,11 @@ Friend Class frmMain
     Private Sub EnableForm(ByRef blnEnable As Boolean)
 
         mnuFile.Enabled = blnEnable
-        mnuDevice.Enabled = blnEnable
+        mnuDevice.Enabled = blnEnable And mobjDevice IsNot Nothing
         mnuHelp.Enabled = blnEnable
         cboDevices.Enabled = blnEnable
         cboWriteSpeed.Enabled = blnEnable
-        cmdWriteDisc.Enabled = blnEnable
+        cmdWriteDisc.Enabled = blnEnable And mobjDevice IsNot Nothing
         chkCacheImage.Enabled = blnEnable
         chkTestMode.Enabled = blnEnable
         chkDiscAtOnce.Enabled = blnEnable
@@ -419,7 +419,7 @@ Friend Class frmMain
 
         If lvwAudioTracks.SelectedItems.Count = 0 Then Exit Sub
 
-        mobjAudioImage.RemoveTrack(lvwAudioTracks.SelectedItems.Item(0).Index)
+        mobjAudioImage.RemoveTrack(lvwAudioTracks.SelectedItems.Item(0).Index + 1)
         LoadTrackList()
     End Sub
 

@@ -54,8 +54,8 @@ namespace SelviTor.NMSDVDNet
         string GetTrackFileName(short track);
         /// <summary>Decodes the file and inserts it at the 1-based position (past the end appends). False when it cannot be decoded.</summary>
         bool InsertTrack(string path, short position);
-        /// <summary>Removes a track by its 0-based list index, the index the track list passes.</summary>
-        bool RemoveTrack(int index);
+        /// <summary>Removes a track by its 1-based number, like the other track calls.</summary>
+        bool RemoveTrack(int track);
         void ClearTracks();
         /// <summary>Starts the write; false when it cannot start. Progress and the result follow as status events.</summary>
         bool WriteDisc(IDevice device);
@@ -355,15 +355,15 @@ namespace SelviTor.NMSDVDNet
             return true;
         }
 
-        public bool RemoveTrack(int index)
+        public bool RemoveTrack(int track)
         {
             AudioTrack t;
             lock (_tracks)
             {
-                if (_writing || index < 0 || index >= _tracks.Count)
+                if (_writing || track < 1 || track > _tracks.Count)
                     return false;
-                t = _tracks[index];
-                _tracks.RemoveAt(index);
+                t = _tracks[track - 1];
+                _tracks.RemoveAt(track - 1);
             }
             AudioDecoder.Delete(t.PcmFile);
             return true;

@@ -91,6 +91,10 @@ Public Class AudioWriterTests
         mRoot = Ui.ReaderOnly()
         Using form As Form = Ui.Show(FormType, Program)
             Ui.WaitMessage("There are no compatible devices reported.")
+            Assert.False(CType(Ui.Get(form, "cmdWriteDisc"), Button).Enabled)
+            Assert.False(CType(Ui.Get(form, "mnuDevice"), MenuItem).Enabled)
+            Ui.Call(form, "mnuFileClear_Click")
+            Assert.Equal("0 Audio Tracks", Status(form, 0))
             Ui.Call(form, "mnuFileExit_Click")
             Assert.False(form.Visible)
         End Using
