@@ -81,11 +81,28 @@ namespace CSTests
         }
 
         [Fact]
-        public void NoWriterListsNothing()
+        public void NoWriterListsNothingAndTheDeviceCommandsAreOff()
         {
             Ui.ReaderOnly();
             using (var form = Ui.Show(new frmMain()))
+            {
                 Assert.Empty(Ui.Get<ComboBox>(form, "cboDevices").Items);
+                Assert.False(Ui.Get<MenuItem>(form, "mnuDevice").Enabled);
+                Assert.False(Ui.Get<Button>(form, "btnWriteDisc").Enabled);
+                Assert.False(Ui.Get<CheckBox>(form, "chkImportLast").Enabled);
+            }
+        }
+
+        [Fact]
+        public void FailedStartClosesTheWindow()
+        {
+            // The recorder folder is a file, so the engine cannot start.
+            File.WriteAllText(Ui.NewDrives(), "");
+            var form = new frmMain();
+            // Mono's Show stops with an error when Load has closed the window.
+            Record.Exception(() => form.Show());
+            Ui.WaitMessage("Devices Cannot be initialized...Contact support!");
+            Assert.True(form.IsDisposed);
         }
 
         [Fact]
@@ -99,8 +116,11 @@ namespace CSTests
             {
                 AddFile(form, NewFile(root, "x.bin", 10000));
                 Assert.Equal(new[] { "\\x.bin 9.77 KB" }, Rows(form));
-                Ui.Choose(Path.Combine(root + "-src", "Docs"));
-                Ui.Call(form, "btnAddFolder_Click");
+                for (int i = 0; i < 2; i++)
+                {
+                    Ui.Choose(Path.Combine(root + "-src", "Docs"));
+                    Ui.Call(form, "btnAddFolder_Click");
+                }
                 Assert.Equal(new[] { "\\Docs\\a.txt 1.50 KB", "\\Docs\\b.txt 1.50 KB", "\\x.bin 9.77 KB" }, Rows(form).OrderBy(r => r, System.StringComparer.Ordinal));
                 Assert.Equal("Data Image Size: 0.01 MB|Files: 3|Free Space: 650.39 MB", Status(form));
             }
@@ -136,7 +156,9 @@ namespace CSTests
                 Ui.Get<CheckBox>(form, "chkImportLast").Checked = true;
                 string file = NewFile(root, "x.bin", 10000);
                 AddFile(form, file);
-                Ui.Call(form, "btnWriteDisc_Click");
+                // Another program has the file open for reading.
+                using (new FileStream(file, FileMode.Open, FileAccess.Read, FileShare.Read))
+                    Ui.Call(form, "btnWriteDisc_Click");
                 Assert.Equal(new[] { "Write is completed!" }, Ui.Messages);
                 Assert.StartsWith("Completed!|0000010000 of 0000010000 Written|", Status(form));
                 var files = DiscFiles(root, 2, "SESSION1");
@@ -188,7 +210,7 @@ namespace CSTests
                 // Another program finalizes the disc just as the write starts: after the check, before the open.
                 form.BeginInvoke((MethodInvoker)(() => Ui.SetRecorder(root, "1", "finalized", "true")));
                 Ui.Call(form, "btnWriteDisc_Click");
-                Assert.StartsWith("Error opening dynamic session:", Ui.Messages.Single());
+                Assert.StartsWith("Error opening dynamic session:\n", Ui.Messages.Single());
                 Assert.EndsWith("Device Error: (48) Open Session\nThe disc cannot take another session - 05/30/00", Ui.Messages.Single());
                 Assert.True(Ui.Get<Button>(form, "btnWriteDisc").Enabled);
             }

@@ -69,11 +69,14 @@ Public Class DynamicDataWriterTests
     End Sub
 
     <Fact>
-    Public Sub NoWriterIsRefused()
+    Public Sub NoWriterIsRefusedAndTheDeviceCommandsAreOff()
         Ui.ReaderOnly()
         Using form As Form = Ui.Show(FormType, Program)
             Ui.WaitMessage("There are no compatible devices reported.")
             Assert.Empty(CType(Ui.Get(form, "cboDevices"), ComboBox).Items)
+            Assert.False(CType(Ui.Get(form, "mnuDevice"), MenuItem).Enabled)
+            Assert.False(CType(Ui.Get(form, "cmdWriteDisc"), Button).Enabled)
+            Assert.False(CType(Ui.Get(form, "chkImportLast"), CheckBox).Enabled)
         End Using
     End Sub
 

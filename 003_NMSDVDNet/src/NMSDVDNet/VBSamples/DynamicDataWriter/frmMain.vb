@@ -252,14 +252,15 @@ Friend Class frmMain
 	''' </summary>
 	Private Sub EnableForm(ByRef blnEnable As Boolean)
 		mnuFile.Enabled = blnEnable
-		mnuDevice.Enabled = blnEnable
+		' Without a writer there is no device for the device menu, the write or the import.
+		mnuDevice.Enabled = blnEnable And mobjDevice IsNot Nothing
 		cboDevices.Enabled = blnEnable
 		cboWriteSpeed.Enabled = blnEnable
-		cmdWriteDisc.Enabled = blnEnable
+		cmdWriteDisc.Enabled = blnEnable And mobjDevice IsNot Nothing
 		txtVolIdentifier.Enabled = blnEnable
 		cmdAddFolder.Enabled = blnEnable
 		cmdAddFile.Enabled = blnEnable
-		chkImportLast.Enabled = blnEnable
+		chkImportLast.Enabled = blnEnable And mobjDevice IsNot Nothing
 		cmdCancelWrite.Enabled = Not blnEnable
 		
 		mblnUnloadOk = blnEnable
@@ -674,7 +675,12 @@ Friend Class frmMain
         While lngToRead > 0
             bytes = objBinReader.ReadBytes(lngToRead)
 
-            mobjDataImage.WriteDataFile(objFile.DataItem, bytes, lngToRead)
+            ' A failed chunk ends the file; WriteDisc reports the image's write error.
+            If mobjDataImage.WriteDataFile(objFile.DataItem, bytes, lngToRead) = False Then
+                objBinReader.Close()
+                objFileStream.Close()
+                Return False
+            End If
 
             lngAmountRead = lngAmountRead + lngToRead
 

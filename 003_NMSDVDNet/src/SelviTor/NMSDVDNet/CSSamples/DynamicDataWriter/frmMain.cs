@@ -675,11 +675,12 @@ namespace SelviTor.NMSDVDNet.CSSamples.DynamicDataWriter
 			//erro checking and in practice, you may want to disable more controls in order from user interference and undesirable side effects.
 			//Once the operation is completed, we re-enable the controls...depending on the bEnable value.
 			mnuFile.Enabled = bEnable;
-			mnuDevice.Enabled = bEnable;
+			// Without a writer there is no device for the device menu, the write or the import.
+			mnuDevice.Enabled = bEnable && _device != null;
 			cboDevices.Enabled = bEnable;
 			cboWriteSpeed.Enabled = bEnable;
-			btnWriteDisc.Enabled = bEnable;
-			chkImportLast.Enabled = bEnable;
+			btnWriteDisc.Enabled = bEnable && _device != null;
+			chkImportLast.Enabled = bEnable && _device != null;
 			txtVolumeID.Enabled = bEnable;
 			lvwImageFiles.Enabled = bEnable;
 			btnAddFile.Enabled = bEnable;
@@ -1007,6 +1008,8 @@ namespace SelviTor.NMSDVDNet.CSSamples.DynamicDataWriter
 			if (! bInitialized)
 			{
 				MessageBox.Show("Devices Cannot be initialized...Contact support!");
+				// Closing is refused until _closeOK is set.
+				_closeOK = true;
 				Close();
 				Application.Exit();
 				return;
@@ -1294,7 +1297,7 @@ namespace SelviTor.NMSDVDNet.CSSamples.DynamicDataWriter
 				//We pull the error code back..and construct a message string for a message box later.
 				//Each operation sets the error code and you will need to obtain these via that manner
 				sErrorMsg = GetWriteErrorMsg(_dataImage.GetWriteError(), _dataImage.ImageID);
-				MessageBox.Show("Error opening dynamic session:\\n" + sErrorMsg);
+				MessageBox.Show("Error opening dynamic session:\n" + sErrorMsg);
 				
 				//return back to the caller
 				EnableControls(true);
@@ -1342,13 +1345,13 @@ namespace SelviTor.NMSDVDNet.CSSamples.DynamicDataWriter
 			if (bError)
 			{
 				sbrStatus.Panels[0].Text = "Error writing dynamic files...";
-				sMsg = "Error writng the dynamically created file: \\r\\n" + sErrorMsg2;
+				sMsg = "Error writng the dynamically created file: \r\n" + sErrorMsg2;
 				MessageBox.Show(sMsg);
 			}
 			else if (bError2)
 			{
 				sbrStatus.Panels[0].Text = "Error closing the dynamic session...";
-				sMsg = "Error closing the dynamic session: \\r\\n" + sErrorMsg3;
+				sMsg = "Error closing the dynamic session: \r\n" + sErrorMsg3;
 				MessageBox.Show(sMsg);
 			}
 			else if (_cancelWrite)
@@ -1408,13 +1411,19 @@ namespace SelviTor.NMSDVDNet.CSSamples.DynamicDataWriter
 			sbrStatus.Panels[0].Text = "Writing - " + fileItem.SourceFilePath;
 			
 			//read the data from the source file and copy it to the dynamic file we setup
-			System.IO.FileStream stream = new System.IO.FileStream(fileItem.SourceFilePath, System.IO.FileMode.Open);
+			System.IO.FileStream stream = new System.IO.FileStream(fileItem.SourceFilePath, System.IO.FileMode.Open, System.IO.FileAccess.Read);
 			System.IO.BinaryReader reader = new System.IO.BinaryReader(stream);
 			
 			while (lResult>0)
 			{
 				pBuffer = reader.ReadBytes((int)lResult);
-				_dataImage.WriteDataFile(fileItem.DataItem, pBuffer, (uint)lResult);
+				// A failed chunk ends the file; WriteDisc reports the image's write error.
+				if (! _dataImage.WriteDataFile(fileItem.DataItem, pBuffer, (uint)lResult))
+				{
+					reader.Close();
+					stream.Close();
+					return false;
+				}
 				
 				//Update the count.
 				lCntOffset += lResult;
@@ -1449,6 +1458,9 @@ namespace SelviTor.NMSDVDNet.CSSamples.DynamicDataWriter
 			//but also not add all files into the regular ListView. The reason for this is performance.  Please note that for a larger group
 			//of files, hashing is inappropriate approach.  Since the FileItem is added to the collection before it is sent to AddItem, we will not
 			//receive the events that the user added a new file.  In fcat, we have disabled the listview memeber to do adding manually.
+
+			// A file already queued (the same folder added again) is not queued twice.
+			if (_hashFilesToWrite.ContainsKey(sSourcePath)) return;
 
 			//Create the item
 			FileItem fileItem;
