@@ -69,6 +69,31 @@ namespace CSTests
         }
 
         [Fact]
+        public void NoWriterStartsWithTheDeviceCommandsOff()
+        {
+            Ui.ReaderOnly();
+            using (var form = Ui.Show(new frmMain()))
+            {
+                Assert.Equal("New Disc", Tree(form).Nodes[0].Text);
+                Assert.False(form.mnuDevice.Enabled);
+                Assert.False(Ui.Get<MenuItem>(form, "mnuImportLastSession").Enabled);
+                Assert.False(Ui.Get<Button>(form, "btnWriteDisc").Enabled);
+            }
+        }
+
+        [Fact]
+        public void FailedStartClosesTheWindow()
+        {
+            // The recorder folder is a file, so the engine cannot start.
+            File.WriteAllText(Ui.NewDrives(), "");
+            var form = new frmMain();
+            // Mono's Show stops with an error when Load has closed the window.
+            Record.Exception(() => form.Show());
+            Ui.WaitMessage("Devices Cannot be initialized...Contact support!");
+            Assert.True(form.IsDisposed);
+        }
+
+        [Fact]
         public void DropsBuildTheLayoutAndRenamesFollowIt()
         {
             using (var form = Start("a.txt", @"Docs/b.txt", @"Docs/Sub/c.txt"))

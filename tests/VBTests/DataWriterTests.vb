@@ -51,6 +51,17 @@ Public Class DataWriterTests
     End Function
 
     <Fact>
+    Public Sub NoWriterIsRefusedAndTheDeviceCommandsAreOff()
+        Ui.ReaderOnly()
+        Using form As Form = Ui.Show("NMSDVDNet.VBSamples.DataWriter.frmMain", "DataWriterVB")
+            Ui.WaitMessage("There are no compatible devices reported.")
+            For Each command As String In {"mnuDevice", "mnuFileImportLastSession", "cmdWriteDisc"}
+                Assert.False(CType(Ui.Get(form, command), Object).Enabled)
+            Next
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub LayoutFollowsDropsRenamesRemovalsVolumeIdAndClear()
         Using form As Form = Open()
             Drop(form, "tvwFolders", Path.Combine(mSrc, "Docs"))

@@ -941,13 +941,15 @@ ErrProcess:
 	
 	Private Sub EnableForm( ByRef blnEnable As Boolean)
 		mnuFile.Enabled = blnEnable
-		mnuDevice.Enabled = blnEnable
+		' Without a writer there is no device for the device menu, the import or the write.
+		mnuDevice.Enabled = blnEnable And Not mobjDevice Is Nothing
+		mnuFileImportLastSession.Enabled = Not mobjDevice Is Nothing
 		mnuHelp.Enabled = blnEnable
 		cboDevices.Enabled = blnEnable
 		cboWriteSpeed.Enabled = blnEnable
 		lvwImageFiles.Enabled = blnEnable
 		tvwFolders.Enabled = blnEnable
-		cmdWriteDisc.Enabled = blnEnable
+		cmdWriteDisc.Enabled = blnEnable And Not mobjDevice Is Nothing
 		chkCacheImage.Enabled = blnEnable
 		chkFinalizeDisc.Enabled = blnEnable
 		chkTestWrite.Enabled = blnEnable

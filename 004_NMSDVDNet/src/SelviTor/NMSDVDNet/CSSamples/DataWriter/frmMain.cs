@@ -1204,11 +1204,13 @@ namespace SelviTor.NMSDVDNet.CSSamples.DataWriter
 		private void EnableControls(bool bEnable)
 		{
 			mnuFile.Enabled = bEnable;
-			mnuDevice.Enabled = bEnable;
+			// Without a writer there is no device for the device menu, the import or the write.
+			mnuDevice.Enabled = bEnable && _device != null;
+			mnuImportLastSession.Enabled = _device != null;
 			mnuHelp.Enabled = bEnable;
 			cboDevices.Enabled = bEnable;
 			cboWriteSpeed.Enabled = bEnable;
-			btnWriteDisc.Enabled = bEnable;
+			btnWriteDisc.Enabled = bEnable && _device != null;
 			chkCacheImage.Enabled = bEnable;
 			chkFinalizeDisc.Enabled = bEnable;
 			chkTestWrite.Enabled = bEnable;
@@ -1221,10 +1223,9 @@ namespace SelviTor.NMSDVDNet.CSSamples.DataWriter
 			tvwFolders.Enabled = bEnable;
 			lvwImageFiles.Enabled = bEnable;
 
-			// This reads _device, so a device must already be selected. Buffer protection is
-			// always forced on and can be toggled only when the drive reports under-run-free
-			// support.
-			if (_device.IsFeatureSupported(IDevice.eFeatures.FEATURE_BUFFER_UNDER_RUN_FREE))
+			// This reads _device when a device is selected. Buffer protection is always forced on
+			// and can be toggled only when the drive reports under-run-free support.
+			if (_device != null && _device.IsFeatureSupported(IDevice.eFeatures.FEATURE_BUFFER_UNDER_RUN_FREE))
 			{
 				chkBufferProtect.Enabled = bEnable;
 				chkBufferProtect.Checked = true;
@@ -1747,6 +1748,8 @@ namespace SelviTor.NMSDVDNet.CSSamples.DataWriter
 			if (!_dvdEngine.Initialize(false))
 			{
 				MessageBox.Show("Devices Cannot be initialized...Contact support!");
+				// Closing is refused until _closeOK is set.
+				_closeOK = true;
 				this.Close();
 				// Close alone during Load does not end the message loop started by
 				// Application.Run, so the application is exited as well.
