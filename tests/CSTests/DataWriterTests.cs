@@ -84,13 +84,7 @@ namespace CSTests
         [Fact]
         public void FailedStartClosesTheWindow()
         {
-            // The recorder folder is a file, so the engine cannot start.
-            File.WriteAllText(Ui.NewDrives(), "");
-            var form = new frmMain();
-            // Mono's Show stops with an error when Load has closed the window.
-            Record.Exception(() => form.Show());
-            Ui.WaitMessage("Devices Cannot be initialized...Contact support!");
-            Assert.True(form.IsDisposed);
+            Assert.True(Ui.ClosesWhenTheEngineCannotStart(() => new frmMain()));
         }
 
         [Fact]

@@ -133,6 +133,17 @@ namespace CSTests
             return root;
         }
 
+        /// <summary>Shows a form whose engine cannot start (the recorder folder is a file); true when its Load closed it after the message.</summary>
+        public static bool ClosesWhenTheEngineCannotStart(Func<Form> create)
+        {
+            File.WriteAllText(NewDrives(), "");
+            Form form = create();
+            // Mono's Show stops with an error when Load has closed the window.
+            Record.Exception(() => form.Show());
+            WaitMessage("Devices Cannot be initialized...Contact support!");
+            return form.IsDisposed;
+        }
+
         /// <summary>Sets a line of a recorder's recorder.txt, e.g. ("1", "media", "CD-R").</summary>
         public static void SetRecorder(string root, string folder, string key, string value)
         {
