@@ -234,7 +234,7 @@
 		'mnuFileExit
 		'
 		Me.mnuFileExit.Index = 2
-		Me.mnuFileExit.Shortcut = System.Windows.Forms.Shortcut.CtrlX
+		Me.mnuFileExit.Shortcut = System.Windows.Forms.Shortcut.AltF4
 		Me.mnuFileExit.Text = "Exit"
 		'
 		'mnuDevice

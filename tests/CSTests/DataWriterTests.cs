@@ -168,6 +168,7 @@ namespace CSTests
                 Ui.Call(form, "btnCancel_Click");
                 Ui.WaitMessage("Write Cancelled!");
                 Assert.False(File.Exists(Track(1)));
+                Ui.CutKeepsTheWindowOpen(form, "txtVolumeID");
                 Ui.Call(form, "mnuFileExit_Click");
                 Assert.False(form.Visible);
             }

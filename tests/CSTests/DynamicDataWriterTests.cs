@@ -260,6 +260,7 @@ namespace CSTests
                 Assert.Equal(100, Ui.Get<ProgressBar>(form, "prgTotal").Value);
                 Assert.StartsWith("Erase operation complete!!!|", Status(form));
                 Assert.False(File.Exists(Path.Combine(root, "1", "track01.iso")));
+                Ui.CutKeepsTheWindowOpen(form, "txtVolumeID");
                 Ui.Call(form, "mnuFileExit_Click");
                 Assert.False(form.Visible);
             }

@@ -144,6 +144,13 @@ namespace CSTests
             return form.IsDisposed;
         }
 
+        /// <summary>Presses Ctrl+X (cut) in a text box, as its command-key handling gets the key; the window must stay open.</summary>
+        public static void CutKeepsTheWindowOpen(Form form, string box)
+        {
+            Call(Get(form, box), "ProcessCmdKey", new Message(), Keys.Control | Keys.X);
+            Assert.True(form.Visible);
+        }
+
         /// <summary>Sets a line of a recorder's recorder.txt, e.g. ("1", "media", "CD-R").</summary>
         public static void SetRecorder(string root, string folder, string key, string value)
         {

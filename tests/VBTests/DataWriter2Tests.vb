@@ -103,6 +103,7 @@ Public Class DataWriter2Tests
             Ui.Call(form, "cmdCancelWrite_Click")
             Ui.WaitMessage("Write Cancelled!")
             Assert.Empty(DataWriterTests.Tracks(mRoot))
+            Ui.CutKeepsTheWindowOpen(form, "txtVolIdentifier")
             Ui.Call(form, "mnuFileExit_Click")
             Assert.False(form.Visible)
         End Using

@@ -161,6 +161,7 @@ Public Class DataWriterTests
             Ui.Call(form, "cmdCancel_Click")
             Ui.WaitMessage("Write Cancelled!")
             Assert.Empty(Tracks(mRoot))
+            Ui.CutKeepsTheWindowOpen(form, "txtVolIdentifier")
             Ui.Call(form, "mnuFileExit_Click")
             Assert.False(form.Visible)
         End Using

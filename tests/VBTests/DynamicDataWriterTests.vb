@@ -217,6 +217,7 @@ Public Class DynamicDataWriterTests
             Assert.Equal(100, CType(Ui.Get(form, "prgTotalProgress"), ProgressBar).Value)
             Assert.StartsWith("Erase operation complete!!!|", Status(form))
             Assert.False(IO.File.Exists(Path.Combine(root, "1", "track01.iso")))
+            Ui.CutKeepsTheWindowOpen(form, "txtVolIdentifier")
             Ui.Call(form, "mnuFileExit_Click")
             Assert.False(form.Visible)
         End Using

@@ -75,6 +75,12 @@ Public Module Ui
         Throw New MissingMemberException(o.GetType().Name, name)
     End Function
 
+    ''' <summary>Presses Ctrl+X (cut) in a text box, as its command-key handling gets the key; the window must stay open.</summary>
+    Public Sub CutKeepsTheWindowOpen(form As Form, box As String)
+        [Call]([Get](form, box), "ProcessCmdKey", New Message(), Keys.Control Or Keys.X)
+        Assert.True(form.Visible)
+    End Sub
+
     Public Function Text(o As Object, name As String) As String
         Return CType([Get](o, name), Control).Text
     End Function

@@ -430,7 +430,7 @@ Partial Class frmMain
         'mnuFileExit
         '
         Me.mnuFileExit.Index = 14
-        Me.mnuFileExit.Shortcut = System.Windows.Forms.Shortcut.CtrlX
+        Me.mnuFileExit.Shortcut = System.Windows.Forms.Shortcut.AltF4
         Me.mnuFileExit.Text = "Exit"
         '
         'mnuDevice

@@ -158,7 +158,7 @@ namespace SelviTor.NMSDVDNet.CSSamples.DynamicDataWriter
 			// mnuFileExit
 			// 
 			this.mnuFileExit.Index = 2;
-			this.mnuFileExit.Shortcut = System.Windows.Forms.Shortcut.CtrlX;
+			this.mnuFileExit.Shortcut = System.Windows.Forms.Shortcut.AltF4;
 			this.mnuFileExit.Text = "Exit";
 			this.mnuFileExit.Click += new System.EventHandler(this.mnuFileExit_Click);
 			// 

@@ -284,7 +284,7 @@ namespace SelviTor.NMSDVDNet.CSSamples.DataWriter
 			// mnuFileExit
 			// 
 			this.mnuFileExit.Index = 12;
-			this.mnuFileExit.Shortcut = System.Windows.Forms.Shortcut.CtrlX;
+			this.mnuFileExit.Shortcut = System.Windows.Forms.Shortcut.AltF4;
 			this.mnuFileExit.Text = "Exit";
 			this.mnuFileExit.Click += new System.EventHandler(this.mnuFileExit_Click);
 			// 
