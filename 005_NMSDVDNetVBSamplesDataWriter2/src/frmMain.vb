@@ -364,13 +364,14 @@ Friend Class frmMain
 	
 	Private Sub EnableForm(ByRef blnEnable As Boolean)
 		mnuFile.Enabled = blnEnable
-		mnuDevice.Enabled = blnEnable
+		' Without a writer there is no device for the device menu, the write or the import.
+		mnuDevice.Enabled = blnEnable And mobjDevice IsNot Nothing
 		cboDevices.Enabled = blnEnable
-		cmdWriteDisc.Enabled = blnEnable
+		cmdWriteDisc.Enabled = blnEnable And mobjDevice IsNot Nothing
 		txtVolIdentifier.Enabled = blnEnable
 		cmdAddFolder.Enabled = blnEnable
 		cmdAddFile.Enabled = blnEnable
-		chkImportLast.Enabled = blnEnable
+		chkImportLast.Enabled = blnEnable And mobjDevice IsNot Nothing
 		cboWriteSpeed.Enabled = blnEnable
 		lvwItems.Enabled = blnEnable
 		' Cancel is the inverse of every other control, so it is clickable only while a write is
@@ -578,12 +579,9 @@ ErrHandler:
 				'I't's a DVD+RW Disc (same as DVD-RW disc)
 			ElseIf (mobjDevice.IsFeatureSupported(IDevice.eFeatures.FEATURE_DVD_PLUS_RW) And (lMediaType = IDiscInfo.eMediaType.MEDIA_DVD_PLUS_RW)) Then 
 				blnQuickErase = True
-			Else
-				MsgBox("Selected drive does not support re-writable discs of this format.", MsgBoxStyle.Information, System.Reflection.Assembly.GetExecutingAssembly.GetName.Name)
-				Exit Sub
 			End If
 			
-			If Not mobjDevice.EraseDisc(True, mobjDevice.GetMaxWriteSpeed) Then
+			If Not mobjDevice.EraseDisc(blnQuickErase, mobjDevice.GetMaxWriteSpeed) Then
 				MsgBox("Could not start Erase operation!!!", MsgBoxStyle.Critical, System.Reflection.Assembly.GetExecutingAssembly.GetName.Name)
 			End If
 		End If

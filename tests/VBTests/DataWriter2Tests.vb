@@ -84,10 +84,13 @@ Public Class DataWriter2Tests
     End Sub
 
     <Fact>
-    Public Sub NoWriterIsRefusedAndExitStillCloses()
+    Public Sub NoWriterIsRefusedTheDeviceCommandsAreOffAndExitStillCloses()
         Ui.ReaderOnly()
         Using form As Form = Ui.Show("NMSDVDNet.VBSamples.DataWriter2.frmMain", "DataWriter2VB")
             Ui.WaitMessage("There are no compatible devices reported.")
+            For Each command As String In {"mnuDevice", "cmdWriteDisc", "chkImportLast"}
+                Assert.False(CType(Ui.Get(form, command), Object).Enabled)
+            Next
             Ui.Call(form, "mnuFileExit_Click")
             Assert.False(form.Visible)
         End Using
@@ -109,16 +112,18 @@ Public Class DataWriter2Tests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub EraseInTheMainWindowEmptiesTheDvd()
+    <Theory>
+    <InlineData("1")>
+    <InlineData("2")>
+    Public Sub EraseInTheMainWindowEmptiesTheCdrwOrTheDvd(recorder As String)
         Using form As Form = Open()
-            Ui.AddDataSession(mRoot, "2", 1, "a.txt")
-            CType(Ui.Get(form, "cboDevices"), ComboBox).SelectedIndex = 1
+            Ui.AddDataSession(mRoot, recorder, 1, "a.txt")
+            CType(Ui.Get(form, "cboDevices"), ComboBox).SelectedIndex = CInt(recorder) - 1
             Ui.Call(form, "mnuDeviceErase_Click")
             Ui.WaitMessage("Erase Completed!!!")
             Assert.Equal(100, CType(Ui.Get(form, "prgTotal"), ProgressBar).Value)
             Assert.Equal("Erase operation complete!!!", DataWriterTests.Panel(form, 0))
-            Assert.Empty(DataWriterTests.Tracks(mRoot, "2"))
+            Assert.Empty(DataWriterTests.Tracks(mRoot, recorder))
         End Using
     End Sub
 
