@@ -88,9 +88,7 @@ Public Class DataWriter2Tests
         Ui.ReaderOnly()
         Using form As Form = Ui.Show("NMSDVDNet.VBSamples.DataWriter2.frmMain", "DataWriter2VB")
             Ui.WaitMessage("There are no compatible devices reported.")
-            For Each command As String In {"mnuDevice", "cmdWriteDisc", "chkImportLast"}
-                Assert.False(CType(Ui.Get(form, command), Object).Enabled)
-            Next
+            Ui.AssertOff(form, "mnuDevice", "cmdWriteDisc", "chkImportLast")
             Ui.Call(form, "mnuFileExit_Click")
             Assert.False(form.Visible)
         End Using

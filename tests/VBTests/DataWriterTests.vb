@@ -55,9 +55,7 @@ Public Class DataWriterTests
         Ui.ReaderOnly()
         Using form As Form = Ui.Show("NMSDVDNet.VBSamples.DataWriter.frmMain", "DataWriterVB")
             Ui.WaitMessage("There are no compatible devices reported.")
-            For Each command As String In {"mnuDevice", "mnuFileImportLastSession", "cmdWriteDisc"}
-                Assert.False(CType(Ui.Get(form, command), Object).Enabled)
-            Next
+            Ui.AssertOff(form, "mnuDevice", "mnuFileImportLastSession", "cmdWriteDisc")
         End Using
     End Sub
 

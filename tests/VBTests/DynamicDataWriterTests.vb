@@ -74,9 +74,7 @@ Public Class DynamicDataWriterTests
         Using form As Form = Ui.Show(FormType, Program)
             Ui.WaitMessage("There are no compatible devices reported.")
             Assert.Empty(CType(Ui.Get(form, "cboDevices"), ComboBox).Items)
-            Assert.False(CType(Ui.Get(form, "mnuDevice"), MenuItem).Enabled)
-            Assert.False(CType(Ui.Get(form, "cmdWriteDisc"), Button).Enabled)
-            Assert.False(CType(Ui.Get(form, "chkImportLast"), CheckBox).Enabled)
+            Ui.AssertOff(form, "mnuDevice", "cmdWriteDisc", "chkImportLast")
         End Using
     End Sub
 

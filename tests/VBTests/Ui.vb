@@ -81,6 +81,13 @@ Public Module Ui
         Assert.True(form.Visible)
     End Sub
 
+    ''' <summary>Asserts that these controls or menu items of the form are disabled.</summary>
+    Public Sub AssertOff(form As Form, ParamArray names() As String)
+        For Each name As String In names
+            Assert.False(CType([Get](form, name), Object).Enabled, name)
+        Next
+    End Sub
+
     Public Function Text(o As Object, name As String) As String
         Return CType([Get](o, name), Control).Text
     End Function
