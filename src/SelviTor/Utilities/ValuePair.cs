@@ -1,6 +1,8 @@
 namespace SelviTor.Utilities
 {
     /// <summary>
+    /// Pairs a display label with a numeric value; ToString returns only the label, so list
+    /// controls show the key.
     /// Both members stay changeable after construction, and nothing checks the key for null or
     /// duplicates.
     /// </summary>
