@@ -330,12 +330,9 @@ Friend Class frmMain
 	
 	Public Sub mnuDeviceCloseTray_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuDeviceCloseTray.Click
 		
-		Dim ScrObjDevice As IDevice
+		If mobjDevice Is Nothing Then Exit Sub
 		
-		ScrObjDevice = mobjDevice
-		If ScrObjDevice Is Nothing Then Exit Sub
-		
-		ScrObjDevice.Load(True)
+		mobjDevice.Load(True)
 		
 	End Sub	
 	
@@ -345,12 +342,9 @@ Friend Class frmMain
 
     Public Sub mnuDeviceEject_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuDeviceEject.Click
 		
-		Dim ScrObjDevice As IDevice
+		If mobjDevice Is Nothing Then Exit Sub
 		
-		ScrObjDevice = mobjDevice
-		If ScrObjDevice Is Nothing Then Exit Sub
-		
-		ScrObjDevice.Eject(True)
+		mobjDevice.Eject(True)
 		
 	End Sub	
 	
