@@ -198,7 +198,7 @@ Friend Class frmMain
 	''' </summary>
 	Private Sub PopulateTrackInfo()
 		
-		Dim s32SessionId As Integer
+		Dim s32VolumeTypes As Integer
 		Dim s16SessionNum As Short
 		Dim s16CurrentSession As Short
 		Dim s16TrackNum As Short
@@ -256,18 +256,18 @@ Friend Class frmMain
 				
 				strText = strText & "(Data)"
 				
-				s32SessionId = mobjDevice.GetLogicalVolumeTypes(s16TrackNum)
+				s32VolumeTypes = mobjDevice.GetLogicalVolumeTypes(s16TrackNum)
 				
 				' Volume types are bit flags, and one track may report several of them.
-				If (s32SessionId And IDevice.eLogicalVolumeTypes.NMS_LOGICAL_VOLUME_ISO9660) Then
+				If (s32VolumeTypes And IDevice.eLogicalVolumeTypes.NMS_LOGICAL_VOLUME_ISO9660) Then
 					strText = strText & " ISO9660 "
 				End If
 				
-				If (s32SessionId And IDevice.eLogicalVolumeTypes.NMS_LOGICAL_VOLUME_JOLIET) Then
+				If (s32VolumeTypes And IDevice.eLogicalVolumeTypes.NMS_LOGICAL_VOLUME_JOLIET) Then
 					strText = strText & " JOLIET "
 				End If
 				
-				If (s32SessionId And IDevice.eLogicalVolumeTypes.NMS_LOGICAL_VOLUME_UDF) Then
+				If (s32VolumeTypes And IDevice.eLogicalVolumeTypes.NMS_LOGICAL_VOLUME_UDF) Then
 					strText = strText & " UDF "
 				End If
 				
