@@ -184,7 +184,7 @@ Friend Class frmMain
 
         Dim objDiscInfo As IDiscInfo
         Dim objFreeSpaceMSF As New MSF
-        Dim intTrackLen As New MSF
+        Dim objImageSizeMSF As New MSF
         Dim strMsg As String
 
         ' Refresh first so a disc swapped since the last check is seen.
@@ -204,13 +204,13 @@ Friend Class frmMain
 
         'Check Free Space
         objFreeSpaceMSF.Set(mobjDevice.GetFreeSpaceBlocks(False))
-        intTrackLen.Set(mobjAudioImage.GetImageSizeBlocks)
+        objImageSizeMSF.Set(mobjAudioImage.GetImageSizeBlocks)
 
         ' Space is compared in blocks, and the MSF strings are only used for the message. CD audio
         ' runs at 75 blocks per second, so a 4:00 image needs 18000 blocks.
-        If objFreeSpaceMSF.GetLBA < intTrackLen.GetLBA Then
+        If objFreeSpaceMSF.GetLBA < objImageSizeMSF.GetLBA Then
             strMsg = "Free Space on the loaded disc is " & objFreeSpaceMSF.GetMSFString & vbNewLine & _
-                           "This audio image requires " & intTrackLen.GetMSFString & " of Free Space!"
+                           "This audio image requires " & objImageSizeMSF.GetMSFString & " of Free Space!"
             MsgBox(strMsg, MsgBoxStyle.Information, Reflection.Assembly.GetExecutingAssembly.GetName.Name)
             CheckWriteDisc = False
             Exit Function
