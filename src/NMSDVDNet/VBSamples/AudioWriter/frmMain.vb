@@ -489,14 +489,12 @@ Friend Class frmMain
 
     Private Sub cboDevices_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboDevices.SelectedIndexChanged
         Dim objSelDevice As ValuePair
-        Dim shtDeviceAddr As Short
 
         ' Skipped while the form is still loading.
         If mblnLoadingform Then Exit Sub
 
         objSelDevice = cboDevices.Items.Item(cboDevices.SelectedIndex)
-        shtDeviceAddr = objSelDevice.Value
-        mobjDevice = mobjDVDEngine.GetDevice(shtDeviceAddr)
+        mobjDevice = mobjDVDEngine.GetDevice(objSelDevice.Value)
 
         LoadWriteSpeedCombo()
 
