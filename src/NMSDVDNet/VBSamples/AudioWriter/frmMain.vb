@@ -156,7 +156,6 @@ Friend Class frmMain
         Dim intLoop As Short
         Dim dblWriteSpeed As Double
         Dim lngWriteSpeed As Integer
-        Dim intIndex As Integer
         Dim shtNumSpeeds As Short
 
         cboWriteSpeed.Items.Clear()
@@ -173,7 +172,7 @@ Friend Class frmMain
                 dblWriteSpeed = mobjDevice.CalculateDisplaySpeed(lngWriteSpeed)
                 ' The item text is the display speed, for example "16.0x". The item value is the
                 ' raw device speed handed to WriteSpeed.
-                intIndex = cboWriteSpeed.Items.Add(New ValuePair(Format(dblWriteSpeed, "#.0") & "x", lngWriteSpeed))
+                cboWriteSpeed.Items.Add(New ValuePair(Format(dblWriteSpeed, "#.0") & "x", lngWriteSpeed))
             Next
         End If
 
