@@ -12,7 +12,7 @@ Partial Class frmMain
 
 	<System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container
-        Dim lvwAudioTracks_Item266034380 As System.Windows.Forms.ListViewItem = New System.Windows.Forms.ListViewItem("")
+        Dim ListViewItem1 As System.Windows.Forms.ListViewItem = New System.Windows.Forms.ListViewItem("")
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmMain))
         Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
         Me.cmdCancel = New System.Windows.Forms.Button
@@ -318,7 +318,7 @@ Partial Class frmMain
         Me.lvwAudioTracks.FullRowSelect = True
         Me.lvwAudioTracks.HeaderStyle = System.Windows.Forms.ColumnHeaderStyle.Nonclickable
         Me.lvwAudioTracks.HideSelection = False
-        Me.lvwAudioTracks.Items.AddRange(New System.Windows.Forms.ListViewItem() {lvwAudioTracks_Item266034380})
+        Me.lvwAudioTracks.Items.AddRange(New System.Windows.Forms.ListViewItem() {ListViewItem1})
         Me.lvwAudioTracks.Location = New System.Drawing.Point(2, 54)
         Me.lvwAudioTracks.Name = "lvwAudioTracks"
         Me.lvwAudioTracks.Size = New System.Drawing.Size(485, 152)
