@@ -255,7 +255,7 @@ Friend Class frmMain
             clsLsvItem.SubItems.Add(objTrackLen.GetMSFString)
         Next
 
-        ' Refresresh the status bar after every change to the list, so track count and space used
+        ' Refresh the status bar after every change to the list, so track count and space used
         ' stay current.
         UpdateImage()
 
