@@ -560,18 +560,18 @@ Friend Class frmMain
         Dim blnCloseFailed As Boolean = False
         mbCancelWrite = False
         Dim objFile As FileItem
-        Dim mstrError As String = ""
-        Dim mstrCloseError As String = ""
-        Dim mstrBadFiles As String = ""
+        Dim strError As String = ""
+        Dim strCloseError As String = ""
+        Dim strBadFiles As String = ""
         mulngTotalBytesWritten = 0
         EnableForm((False))
         sbrStatus.Panels(0).Text = "Opening Session..."
         System.Windows.Forms.Application.DoEvents()
 
         If mobjDataImage.OpenDiscSession(mobjDevice) = False Then
-            mstrError = GetWriteErrorMsg(mobjDataImage.GetWriteError(), mobjDataImage.ImageID)
+            strError = GetWriteErrorMsg(mobjDataImage.GetWriteError(), mobjDataImage.ImageID)
 
-            MsgBox("Error opening dynamic session:" & vbNewLine & mstrError)
+            MsgBox("Error opening dynamic session:" & vbNewLine & strError)
 
             EnableForm((True))
         Else
@@ -586,7 +586,7 @@ Friend Class frmMain
             ' Stops at the first failing file, so later files are not written.
             For Each objFile In mclnFilesToWrite
                 If WriteDynamicFile(objFile) = False Then
-                    mstrBadFiles = GetWriteErrorMsg(mobjDataImage.GetWriteError(), mobjDataImage.ImageID)
+                    strBadFiles = GetWriteErrorMsg(mobjDataImage.GetWriteError(), mobjDataImage.ImageID)
                     blnBadFiles = True
                     Exit For
                 End If
@@ -603,16 +603,16 @@ Friend Class frmMain
 
             If mobjDataImage.CloseDiscSession(False) = False Then
                 blnCloseFailed = True
-                mstrCloseError = GetWriteErrorMsg(mobjDataImage.GetWriteError(), mobjDataImage.ImageID)
+                strCloseError = GetWriteErrorMsg(mobjDataImage.GetWriteError(), mobjDataImage.ImageID)
             End If
             System.Windows.Forms.Application.DoEvents()
 
             If blnBadFiles Then
                 sbrStatus.Panels(0).Text = "Error writing dynamic files..."
-                MsgBox("Error writng the dynamically created file:" & vbNewLine & mstrBadFiles)
+                MsgBox("Error writng the dynamically created file:" & vbNewLine & strBadFiles)
             ElseIf blnCloseFailed Then
                 sbrStatus.Panels(0).Text = "Error closing the dynamic session..."
-                MsgBox("Error closing the dynamic session:" & vbNewLine & mstrCloseError)
+                MsgBox("Error closing the dynamic session:" & vbNewLine & strCloseError)
             ElseIf mbCancelWrite Then
                 sbrStatus.Panels(0).Text = "Cancelled..."
                 MsgBox("Write was cancelled!")
