@@ -50,20 +50,20 @@ Friend Class frmMain
 	''' </summary>
 	Private Sub OnItemAddedHandler(ByVal eventSender As Object, ByVal eventArgs As FileLayout_DataItemEventArgs)
 		Dim objItem As ListViewItem
-		Dim strTmp As String
+		Dim strImagePath As String
 			
 		If eventArgs.dataItem.IsImported() = False Then
 			Exit Sub
 		End If
 		
-		strTmp = eventArgs.dataItem.GetImagePath()
+		strImagePath = eventArgs.dataItem.GetImagePath()
 	
 		If eventArgs.dataItem.IsFolder() Then
-			objItem = lvwItems.Items.Add(strTmp, 0)
+			objItem = lvwItems.Items.Add(strImagePath, 0)
 			objItem.SubItems.Add("")
 			objItem.SubItems.Add(String.Format("{0:MM/dd/yyyy HH:mm:ss tt}", eventArgs.dataItem.GetFileTime()))
 		Else
-			objItem = lvwItems.Items.Add(strTmp, 1)
+			objItem = lvwItems.Items.Add(strImagePath, 1)
 			' Shows bytes / 1024 with at least two integer digits. For example, 1536 bytes gives
 			' "01.50 KB" and 1,536,000 bytes gives "1,500.00 KB".
 			objItem.SubItems.Add(String.Format("{0:0,0.00} KB", eventArgs.dataItem.GetFileSize() / 1024))
@@ -394,7 +394,7 @@ Friend Class frmMain
     End Sub
 	
 	Private Sub cmdWriteDisc_Click(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles cmdWriteDisc.Click
-		Dim mu As ValuePair
+		Dim objWriteSpeed As ValuePair
 		
 		If CheckWriteDisc = False Then
 			Exit Sub
@@ -404,8 +404,8 @@ Friend Class frmMain
 		
 		With mobjDataImage
 			.ImageID = 1
-			mu = cboWriteSpeed.Items(cboWriteSpeed.SelectedIndex)
-			.WriteSpeed = mu.Value
+			objWriteSpeed = cboWriteSpeed.Items(cboWriteSpeed.SelectedIndex)
+			.WriteSpeed = objWriteSpeed.Value
 			' Buffer underrun protection is enabled only when the device reports the feature.
 			.BufferProtect = mobjDevice.IsFeatureSupported(IDevice.eFeatures.DEVICE_FEATURE_BUFFER_UNDERRUN)
 			.DynamicWriteMode = IDynamicDataImage.eDynamicWriteMode.DYNAMIC_WRITE_INCREMENTAL
@@ -514,10 +514,10 @@ Friend Class frmMain
     Private Sub cboDevices_SelectedIndexChanged(ByVal eventSender As Object, _
                                                 ByVal eventArgs As System.EventArgs) _
                                                 Handles cboDevices.SelectedIndexChanged
-        Dim du As ValuePair
+        Dim objSelDevice As ValuePair
 
-        du = cboDevices.Items(cboDevices.SelectedIndex)
-        mobjDevice = mobjDVDEngine.GetDevice(du.Value)
+        objSelDevice = cboDevices.Items(cboDevices.SelectedIndex)
+        mobjDevice = mobjDVDEngine.GetDevice(objSelDevice.Value)
         ' Each drive has its own erase events, so the newly selected one gets the handlers too.
         AssignDelegateHandlers()
 
