@@ -626,7 +626,7 @@ Friend Class frmMain
     End Sub
 
     Private Function WriteDynamicFile(ByRef objFile As FileItem) As Boolean
-        ' The created item is kept on the FileItems for the data and close calls. Nothing means
+        ' The created item is kept on the FileItem for the data and close calls. Nothing means
         ' creation failed.
         objFile.DataItem = mobjDataImage.CreateDataFile(objFile.ImageFilePath, objFile.FileTime)
 
