@@ -1271,11 +1271,11 @@ namespace SelviTor.NMSDVDNet.CSSamples.DynamicDataWriter
 			//A complete example of dynamic image burning demonstrating using the NMSDVD engine IDynamicDataImage interface and IDynamicDataWriter interface
 			//Remember, dynamic images allows you to write individial files to the device without ever having to touch a staging area or file layout.
 			
-			bool bError = false;
-			bool bError2 = false;
+			bool bFileError = false;
+			bool bCloseError = false;
 			string sErrorMsg = "";
-			string sErrorMsg2 = "";
-			string sErrorMsg3 = "";
+			string sFileErrorMsg = "";
+			string sCloseErrorMsg = "";
 			string sMsg;
 			
 			//Unlike a write disc operation, the recorder will open the session, write the file and them close it.  Repeat until we are done writing.
@@ -1317,8 +1317,8 @@ namespace SelviTor.NMSDVDNet.CSSamples.DynamicDataWriter
 				//Write the dynamic file
 				if (! WriteDynamicFile(fileItem))
 				{
-					sErrorMsg2 = GetWriteErrorMsg(_dataImage.GetWriteError(), _dataImage.ImageID);
-					bError = true;
+					sFileErrorMsg = GetWriteErrorMsg(_dataImage.GetWriteError(), _dataImage.ImageID);
+					bFileError = true;
 					break;
 				}
 				// Update the progress bar
@@ -1334,24 +1334,24 @@ namespace SelviTor.NMSDVDNet.CSSamples.DynamicDataWriter
 			//Close the session
 			if (! _dataImage.CloseDiscSession(false))
 			{
-				bError2 = true;
-				sErrorMsg3 = GetWriteErrorMsg(_dataImage.GetWriteError(), _dataImage.ImageID);
+				bCloseError = true;
+				sCloseErrorMsg = GetWriteErrorMsg(_dataImage.GetWriteError(), _dataImage.ImageID);
 			}
 
 			Application.DoEvents();
 
 			//Inform the user of the status..the current book keeping structure of this sample dosen't actually remove files even though
 			//they were written to the device if one of the steps failed because of a drive error.
-			if (bError)
+			if (bFileError)
 			{
 				sbrStatus.Panels[0].Text = "Error writing dynamic files...";
-				sMsg = "Error writng the dynamically created file: \r\n" + sErrorMsg2;
+				sMsg = "Error writng the dynamically created file: \r\n" + sFileErrorMsg;
 				MessageBox.Show(sMsg);
 			}
-			else if (bError2)
+			else if (bCloseError)
 			{
 				sbrStatus.Panels[0].Text = "Error closing the dynamic session...";
-				sMsg = "Error closing the dynamic session: \r\n" + sErrorMsg3;
+				sMsg = "Error closing the dynamic session: \r\n" + sCloseErrorMsg;
 				MessageBox.Show(sMsg);
 			}
 			else if (_cancelWrite)
