@@ -243,26 +243,26 @@ Friend Class frmMain
 	Private Sub LoadWriteSpeedCombo()
 		Dim dblSpeed As Double
 		Dim intCount As Short
-		Dim intCount2 As Integer
-		Dim intCount3 As Short
+		Dim intWriteSpeed As Integer
+		Dim intSpeedCount As Short
 		
 		cboWriteSpeed.Items.Clear()
 		
-		intCount3 = CShort(mobjDevice.GetWriteSpeedCount)
+		intSpeedCount = CShort(mobjDevice.GetWriteSpeedCount)
 		
-		If intCount3 = 0 Then
+		If intSpeedCount = 0 Then
 			' With no speeds reported, a single "MAX" entry with value 0 is offered. That 0 is
 			' what cmdWriteDisc passes as WriteSpeed.
 			cboWriteSpeed.Items.Add(New ValuePair("MAX", 0))
 			'implied max write
 		Else
-			For intCount = 0 To intCount3 - 1
+			For intCount = 0 To intSpeedCount - 1
 				' The entry's value is the raw speed code from the device, and only the text uses
 				' the converted display speed. The raw code is what goes to WriteSpeed.
-				intCount2 = CInt(mobjDevice.GetWriteSpeedValue(intCount))
-				dblSpeed = mobjDevice.CalculateDisplaySpeed(CUInt(intCount2))
+				intWriteSpeed = CInt(mobjDevice.GetWriteSpeedValue(intCount))
+				dblSpeed = mobjDevice.CalculateDisplaySpeed(CUInt(intWriteSpeed))
 				
-				cboWriteSpeed.Items.Add(New ValuePair(String.Format("{0:#.0}x", dblSpeed), intCount2))
+				cboWriteSpeed.Items.Add(New ValuePair(String.Format("{0:#.0}x", dblSpeed), intWriteSpeed))
 			Next intCount
 		End If
 		If cboWriteSpeed.Items.Count > 0 Then
