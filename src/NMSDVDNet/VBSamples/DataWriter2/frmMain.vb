@@ -151,7 +151,7 @@ Friend Class frmMain
 			objItem = lvwItems.Items.Add(strItem, 2)
 			' The size is shown in KB with thousands grouping. For example, 2,621,440 bytes gives
 			' 2560, shown as "2,560.00 KB".
-			objItem.SubItems.Add(String.Format("{0:0,0.00} KB", CDbl(eventArgs.dataItem.GetFileSize / 1024)))
+			objItem.SubItems.Add(String.Format("{0:0,0.00} KB", eventArgs.dataItem.GetFileSize / 1024))
 			objItem.SubItems.Add(String.Format("{0:MM/dd/yyyy HH:mm:ss tt}", eventArgs.dataItem.GetFileTime))
 		End If
 		sbrStatus.Panels(0).Text = "Adding...." & eventArgs.dataItem.GetSourceFilePath
