@@ -52,7 +52,7 @@ Friend Class frmMain
 					prgTotal.Value = eventArgs.status.GetImageProgress
 					
 				Case IWriteStatus.eWriteStatusCode.writeStatus_WriteLeadinData
-					'show curr leadout status
+					'show curr leadin status
 					sbrStatus.Panels(0).Text = "Writing Lead-in...."
 					
 				Case IWriteStatus.eWriteStatusCode.writeStatus_WriteFileData
@@ -345,7 +345,7 @@ Friend Class frmMain
 		' InStrRev gives the 1-based position of the last directory separator ("\" on Windows, "/"
 		' on Linux), which as a 0-based Substring start skips the separator itself.
 		' "C:\Data\a.txt" gives 8, so the result is "a.txt". "C:\"
-		' gives 3, so the result is "" and the image item becomes "\". With no backslash it gives
+		' gives 3, so the result is "" and the image item becomes "\". With no separator it gives
 		' 0, so the whole string comes back.
 		intPos = CShort(InStrRev(strPath, System.IO.Path.DirectorySeparatorChar))
 		GetLastPathItem = strPath.Substring(intPos)
@@ -647,7 +647,7 @@ ErrHandler:
 		
 		mobjDevice.Refresh(False) 'Just to always show current state
 		
-		'Make sure there is code for the file already loaded
+		'Make sure there is a disc already loaded
 		If mobjDevice.GetDiscInfo.GetMediaType = IDiscInfo.eMediaType.MEDIA_NO_MEDIA Then
 			MsgBox("Please Insert a disc before importing!", MsgBoxStyle.Information, System.Reflection.Assembly.GetExecutingAssembly.GetName.Name)
 		Else
