@@ -836,8 +836,7 @@ namespace SelviTor.NMSDVDNet.CSSamples.DataWriter
 		{
 			if (this.InvokeRequired)
 			{
-				OnWriteStatusEventHandler NewDelegate = new OnWriteStatusEventHandler(this.OnWriteStatusHandler);
-				OnWriteStatusEventHandler d = NewDelegate;
+				OnWriteStatusEventHandler d = new OnWriteStatusEventHandler(this.OnWriteStatusHandler);
 				object []o = {sender, e};
 				// Invoke is synchronous, so the raising thread waits until the handler has run on
 				// the UI thread. That is how values written into e reach the library.
@@ -899,8 +898,7 @@ namespace SelviTor.NMSDVDNet.CSSamples.DataWriter
 		{
 			if (this.InvokeRequired)
 			{
-				OnTrackFileStatusEventHandler NewDelegate = new OnTrackFileStatusEventHandler(this.OnTrackFileStatusHandler);
-				OnTrackFileStatusEventHandler d = NewDelegate;
+				OnTrackFileStatusEventHandler d = new OnTrackFileStatusEventHandler(this.OnTrackFileStatusHandler);
 				object []o = {sender, e};
 				this.Invoke(d, o);
 			}
@@ -914,8 +912,7 @@ namespace SelviTor.NMSDVDNet.CSSamples.DataWriter
 		{
 			if (this.InvokeRequired)
 			{
-				OnTrackFileWarningEventHandler NewDelegate = new OnTrackFileWarningEventHandler(this.OnTrackFileWarningHandler);
-				OnTrackFileWarningEventHandler d = NewDelegate;
+				OnTrackFileWarningEventHandler d = new OnTrackFileWarningEventHandler(this.OnTrackFileWarningHandler);
 				object []o = {sender, e};
 				this.Invoke(d, o);
 			}
@@ -934,8 +931,7 @@ namespace SelviTor.NMSDVDNet.CSSamples.DataWriter
 		{
 			if (this.InvokeRequired)
 			{
-				OnWriteErrorEventHandler NewDelegate = new OnWriteErrorEventHandler(this.OnWriteErrorHandler);
-				OnWriteErrorEventHandler d = NewDelegate;
+				OnWriteErrorEventHandler d = new OnWriteErrorEventHandler(this.OnWriteErrorHandler);
 				object []o = {sender, e};
 				this.Invoke(d, o);
 			}
@@ -1080,8 +1076,7 @@ namespace SelviTor.NMSDVDNet.CSSamples.DataWriter
 		{
 			if (this.InvokeRequired)
 			{
-				OnFileVerifyEventHandler NewDelegate = new OnFileVerifyEventHandler(this.OnFileVerifyHandler);
-				OnFileVerifyEventHandler d = NewDelegate;
+				OnFileVerifyEventHandler d = new OnFileVerifyEventHandler(this.OnFileVerifyHandler);
 				object []o = {sender, e};
 				this.Invoke(d, o);
 			}
@@ -1126,8 +1121,7 @@ namespace SelviTor.NMSDVDNet.CSSamples.DataWriter
 		{
 			if (this.InvokeRequired)
 			{
-				OnFileVerifyCompleteEventHandler NewDelegate = new OnFileVerifyCompleteEventHandler(this.OnFileVerifyCompleteHandler);
-				OnFileVerifyCompleteEventHandler d = NewDelegate;
+				OnFileVerifyCompleteEventHandler d = new OnFileVerifyCompleteEventHandler(this.OnFileVerifyCompleteHandler);
 				object []o = {sender, e};
 				this.Invoke(d, o);
 			}
@@ -1143,8 +1137,7 @@ namespace SelviTor.NMSDVDNet.CSSamples.DataWriter
 		{
 			if (this.InvokeRequired)
 			{
-				OnFileVerifyStartEventHandler NewDelegate = new OnFileVerifyStartEventHandler(this.OnFileVerifyStartHandler);
-				OnFileVerifyStartEventHandler d = NewDelegate;
+				OnFileVerifyStartEventHandler d = new OnFileVerifyStartEventHandler(this.OnFileVerifyStartHandler);
 				object []o = {sender, e};
 				this.Invoke(d, o);
 			}
