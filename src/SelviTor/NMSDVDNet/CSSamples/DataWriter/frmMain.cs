@@ -1273,10 +1273,10 @@ namespace SelviTor.NMSDVDNet.CSSamples.DataWriter
 			{
 				for (short i=0; i<iCount; i++ )
 				{
-					uint b = _device.GetWriteSpeedValue(i);
-					double iCalc = _device.CalculateDisplaySpeed(b);
-					string sSpeed = string.Format("{0:N1}x", iCalc);
-					cboWriteSpeed.Items.Add(new ValuePair(sSpeed, b));
+					uint uSpeed = _device.GetWriteSpeedValue(i);
+					double dDisplaySpeed = _device.CalculateDisplaySpeed(uSpeed);
+					string sSpeed = string.Format("{0:N1}x", dDisplaySpeed);
+					cboWriteSpeed.Items.Add(new ValuePair(sSpeed, uSpeed));
 				}
 
 			}
