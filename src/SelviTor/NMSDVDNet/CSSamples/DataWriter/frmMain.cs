@@ -79,8 +79,8 @@ namespace SelviTor.NMSDVDNet.CSSamples.DataWriter
 		internal ProgressBar prgTotal;
 
 		/// <summary>
-		/// This is written only by EnableControls. It is false while a write or save is running,
-		/// and frmMain_Closing then cancels the close.
+		/// This is written by EnableControls, and by frmMain_Load when the engine cannot start. It
+		/// is false while a write or save is running, and frmMain_Closing then cancels the close.
 		/// </summary>
 		private bool _closeOK;
 		private IDevice _device;
