@@ -602,14 +602,11 @@ Friend Class frmMain
 	
 	
 	Public Sub mnuFileRenameFile_Click( ByVal eventSender As System.Object,  ByVal eventArgs As System.EventArgs) Handles mnuFileRenameFile.Click
-		Dim lsiHit As System.Windows.Forms.ListViewItem
-		
 		If lvwImageFiles.SelectedItems.Count = 0 Then
 			MsgBox("No Item Selected.", MsgBoxStyle.Information, System.Reflection.Assembly.GetExecutingAssembly.GetName.Name)
 			Exit Sub
 		End If
 		
-		lsiHit = lvwImageFiles.SelectedItems.Item(0)
 		lvwImageFiles.SelectedItems.Item(0).BeginEdit()
 	End Sub
 	
@@ -980,7 +977,6 @@ ErrProcess:
 	Private Sub DoItemDrop( ByRef e As System.Windows.Forms.DragEventArgs)
 		Dim vStringArray As String()
 		Dim strSourcePath As String
-		Dim strName As String
 		Dim strItemName As String
 		Dim blnDir As Boolean
 		Dim strDestPath As String = ""
@@ -999,16 +995,15 @@ ErrProcess:
 			End If
 		End If
 		For	Each strSourcePath In vStringArray
-			strName = strSourcePath
-			strItemName = GetLastPathItem(strName)
+			strItemName = GetLastPathItem(strSourcePath)
 			
-			blnDir = IsPathDirectory(strName)
+			blnDir = IsPathDirectory(strSourcePath)
 			If blnDir = True Then
 				' Example: the folder C:\x\Photos becomes AddFolder("C:\x\Photos\*.*", "\Photos")
 				' at the root.
-				mobjFileLayout.AddFolder(strName & "\*.*", strDestPath & "\" & strItemName)
+				mobjFileLayout.AddFolder(strSourcePath & "\*.*", strDestPath & "\" & strItemName)
 			Else
-				mobjFileLayout.AddItem(strName, strDestPath & "\" & strItemName)
+				mobjFileLayout.AddItem(strSourcePath, strDestPath & "\" & strItemName)
 			End If
 		Next strSourcePath
 		UpdateImage()
