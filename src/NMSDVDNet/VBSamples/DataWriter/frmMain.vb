@@ -276,13 +276,11 @@ Friend Class frmMain
 	
 	Private Sub OnItemRemovedHandler( ByVal eventSender As System.Object,  ByVal eventArgs As FileLayout_DataItemEventArgs)
 		If eventArgs.dataItem.IsFolder Then
-			If eventArgs.dataItem.IsFolder Then
-				Dim oItem As System.Windows.Forms.TreeNode = FindTreeItem(tvwFolders.Nodes(0), eventArgs.dataItem.GetImagePath)
-				If Not IsNothing(oItem) Then
-					' TreeNode.Remove detaches the node, with its children, from whatever parent
-					' it has (Mono's root collection Remove only finds top-level nodes).
-					oItem.Remove()
-				End If
+			Dim oItem As System.Windows.Forms.TreeNode = FindTreeItem(tvwFolders.Nodes(0), eventArgs.dataItem.GetImagePath)
+			If Not IsNothing(oItem) Then
+				' TreeNode.Remove detaches the node, with its children, from whatever parent
+				' it has (Mono's root collection Remove only finds top-level nodes).
+				oItem.Remove()
 			End If
 		End If
 	End Sub
