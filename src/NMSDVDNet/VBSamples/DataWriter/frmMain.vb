@@ -328,16 +328,16 @@ Friend Class frmMain
 		mobjDataImage.GetVolumeInfo.VolumeID = txtVolIdentifier.Text
 		
 		With mobjDataImage
-			Dim vpView As ValuePair
+			Dim vpItem As ValuePair
 			' Every write path here uses ImageID 1, which OnWriteErrorHandler passes back to
 			' GetWriteErrorMsg.
 			.ImageID = 1
 			' Needs a selected speed. LoadWriteSpeedCombo always leaves index 0 selected once a
 			' device has been chosen.
-			vpView = cboWriteSpeed.Items.Item(cboWriteSpeed.SelectedIndex)
-			.WriteSpeed = vpView.Value
-			vpView = cboVolumeType.Items.Item(cboVolumeType.SelectedIndex)
-			.VolumeType = vpView.Value
+			vpItem = cboWriteSpeed.Items.Item(cboWriteSpeed.SelectedIndex)
+			.WriteSpeed = vpItem.Value
+			vpItem = cboVolumeType.Items.Item(cboVolumeType.SelectedIndex)
+			.VolumeType = vpItem.Value
 			.VerifyData = chkAutoVerify.CheckState = CheckState.Checked
 			.Mode2XA = chkUseMode2XA.CheckState = CheckState.Checked
 			.CacheMode = chkCacheImage.CheckState = CheckState.Checked
@@ -396,8 +396,8 @@ Friend Class frmMain
 		cboVolumeType.Items.Add(New ValuePair("ISO9660/Joliet/UDF Bridge", 7))
 		' Index 4 is the last entry, "ISO9660/Joliet/UDF Bridge".
 		cboVolumeType.SelectedIndex = 4
-		Dim vpView As ValuePair = cboVolumeType.Items.Item(cboVolumeType.SelectedIndex)
-		mobjDataImage.VolumeType = vpView.Value
+		Dim vpItem As ValuePair = cboVolumeType.Items.Item(cboVolumeType.SelectedIndex)
+		mobjDataImage.VolumeType = vpItem.Value
 		mobjDataImage.ISOLevel = IDataImage.eISOLevel.ISO_LEVEL_2
 		mobjDataImage.UseFileDates = True
 		
@@ -625,10 +625,10 @@ Friend Class frmMain
 		' Only these settings are applied. WriteSpeed, Mode2XA, CacheMode and the others keep
 		' whatever the last write set.
 		With mobjDataImage
-			Dim vpView As ValuePair
+			Dim vpItem As ValuePair
 			.ImageID = 1
-			vpView = cboVolumeType.Items.Item(cboVolumeType.SelectedIndex)
-			.VolumeType = vpView.Value
+			vpItem = cboVolumeType.Items.Item(cboVolumeType.SelectedIndex)
+			.VolumeType = vpItem.Value
 			.VerifyData = chkAutoVerify.CheckState = CheckState.Checked
 		End With
 		'START WRITING THE IMAGE FILE
@@ -670,10 +670,10 @@ ErrProcess:
 		End If
 		
 		With mobjDataImage
-			Dim vpView As ValuePair
+			Dim vpItem As ValuePair
 			.ImageID = 1
-			vpView = cboWriteSpeed.Items.Item(cboWriteSpeed.SelectedIndex)
-			.WriteSpeed = vpView.Value
+			vpItem = cboWriteSpeed.Items.Item(cboWriteSpeed.SelectedIndex)
+			.WriteSpeed = vpItem.Value
 			' Verify and cache are forced off, and CloseDisc is forced on, whatever the checkboxes
 			' say. These values stay on mobjDataImage until the next cmdWriteDisc_Click sets them
 			' again from the form.
@@ -713,14 +713,14 @@ ErrProcess:
 	
 	
 	Private Sub cboDevices_SelectedIndexChanged( ByVal eventSender As System.Object,  ByVal eventArgs As System.EventArgs) Handles cboDevices.SelectedIndexChanged
-		Dim shtpos As Short
+		Dim shtDeviceNumber As Short
 		With cboDevices
 			' The Value is the engine's device number, not the combo index, because non-writers
 			' are skipped. Example: if device 0 is a reader and device 1 a writer, combo item 0
 			' holds 1.
-			shtpos = CType(.Items.Item(.SelectedIndex), ValuePair).Value
+			shtDeviceNumber = CType(.Items.Item(.SelectedIndex), ValuePair).Value
 		End With
-		mobjDevice = mobjDVDEngine.GetDevice(shtpos)
+		mobjDevice = mobjDVDEngine.GetDevice(shtDeviceNumber)
 		LoadWriteSpeedCombo()
 		
 		If mobjDevice.IsFeatureSupported(IDevice.eFeatures.FT_BUFFER_PROTECTION) Then
@@ -798,15 +798,15 @@ ErrProcess:
 	Private Sub LoadDeviceCombo()
 		Dim oDevice As IDevice
 		Dim shtDeviceNumber As Short
-		Dim vpView As ValuePair
+		Dim vpItem As ValuePair
 		
 		cboDevices.Items.Clear()
 		For shtDeviceNumber = 0 To mobjDVDEngine.GetDeviceCount - 1
 			oDevice = mobjDVDEngine.GetDevice(shtDeviceNumber)
 			'ADD OUR DISPLAY STRING.
 			If oDevice.IsWriter() Then
-				vpView = New ValuePair(oDevice.GetDeviceString(), shtDeviceNumber)
-				cboDevices.Items.Add(vpView)
+				vpItem = New ValuePair(oDevice.GetDeviceString(), shtDeviceNumber)
+				cboDevices.Items.Add(vpItem)
 			End If
 		Next shtDeviceNumber
 		' With no writer, no device is selected and mobjDevice remains Nothing.
@@ -819,23 +819,23 @@ ErrProcess:
 	
 	Private Sub LoadWriteSpeedCombo()
 		Dim shtSpeed As Short
-		Dim j As Short
-		Dim vpView As ValuePair
+		Dim shtSpeedCount As Short
+		Dim vpItem As ValuePair
 		Dim dblDisplaySpeed As Double
 		
 		cboWriteSpeed.Items.Clear()
 		mobjDevice.Refresh(False)
-		j = mobjDevice.GetWriteSpeedCount
+		shtSpeedCount = mobjDevice.GetWriteSpeedCount
 		' With no reported speeds, one "MAX" entry with value 0 is offered.
-		If j = 0 Then
+		If shtSpeedCount = 0 Then
 			cboWriteSpeed.Items.Add(New ValuePair("MAX", 0))
 		Else
-			For shtSpeed = 0 To j - 1
+			For shtSpeed = 0 To shtSpeedCount - 1
 				Dim lngSpeed As Integer = mobjDevice.GetWriteSpeedValue(shtSpeed)
 				dblDisplaySpeed = mobjDevice.CalculateDisplaySpeed(lngSpeed)
 				' "#.0" drops a leading zero. Example: 4.0 shows as "4.0x", and 0.5 as ".5x".
-				vpView = New ValuePair(String.Format("{0:#.0}x", dblDisplaySpeed), lngSpeed)
-				cboWriteSpeed.Items.Add(vpView)
+				vpItem = New ValuePair(String.Format("{0:#.0}x", dblDisplaySpeed), lngSpeed)
+				cboWriteSpeed.Items.Add(vpItem)
 			Next shtSpeed
 		End If
 		If cboWriteSpeed.Items.Count > 0 Then
@@ -872,22 +872,22 @@ ErrProcess:
 	''' path.
 	''' </summary>
 	Private Function FindTreeItem(ByVal sourceNode As System.Windows.Forms.TreeNode,  ByVal strImagePath As String) As System.Windows.Forms.TreeNode
-		Dim siView As System.Windows.Forms.TreeNode
+		Dim nodChild As System.Windows.Forms.TreeNode
 		'CHECK IF THE SOURCE NODE IS THE DESIRED ONE.
 		If (CStr(sourceNode.Tag) = strImagePath) Then
 			Return sourceNode
 		End If
 		'ITERATE THROUGH EACH SUBNODE.
-		For	Each siView In sourceNode.Nodes
-			If (CStr(siView.Tag) = strImagePath) Then
-				Return siView
+		For	Each nodChild In sourceNode.Nodes
+			If (CStr(nodChild.Tag) = strImagePath) Then
+				Return nodChild
 			Else
-				Dim oRet As System.Windows.Forms.TreeNode = FindTreeItem(siView, strImagePath)
+				Dim oRet As System.Windows.Forms.TreeNode = FindTreeItem(nodChild, strImagePath)
 				If Not IsNothing(oRet) Then
 					Return oRet
 				End If
 			End If
-		Next siView
+		Next nodChild
 		
 		Return Nothing
 	End Function
