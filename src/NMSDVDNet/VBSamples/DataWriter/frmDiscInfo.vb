@@ -50,7 +50,7 @@ Public Class frmDiscInfo
     ''' Fills the status labels, then the physical and logical space labels, then the track tree.
     ''' </summary>
     Private Sub PopulateDiscInfo()
-        Dim intUsedBlocks As UInteger
+        Dim intBlocks As UInteger
         Dim longBytes As UInt64
 
         mobjDevice.Refresh(True)
@@ -157,31 +157,31 @@ Public Class frmDiscInfo
 
         ' False feeds the Physical column and True feeds the Logical column. The same pairing
         ' applies to the used-space and capacity calls below.
-        intUsedBlocks = mobjDevice.GetFreeSpaceBlocks(False)
+        intBlocks = mobjDevice.GetFreeSpaceBlocks(False)
         ' The UInteger block count times a Long is evaluated as a 64-bit Long, so large discs do
         ' not overflow 32 bits. For example, 2,295,104 blocks times 2048 bytes per block gives
         ' 4,700,372,992 bytes.
-        longBytes = intUsedBlocks * CLng(2048)
+        longBytes = intBlocks * CLng(2048)
         ' The 8-digit pattern zero-pads smaller counts, so 359 becomes "00000359". Longer counts
         ' are printed in full, not cut off.
-        lblValuePhysicalFreeSpace.Text = ConvertBytesToMBString(longBytes) & String.Format(" ({0:00000000} Blocks)", intUsedBlocks)
-        intUsedBlocks = mobjDevice.GetFreeSpaceBlocks(True)
-        longBytes = intUsedBlocks * CLng(2048)
-        lblValueLogicalFreeSpace.Text = ConvertBytesToMBString(longBytes) & String.Format(" ({0:00000000} Blocks)", intUsedBlocks)
+        lblValuePhysicalFreeSpace.Text = ConvertBytesToMBString(longBytes) & String.Format(" ({0:00000000} Blocks)", intBlocks)
+        intBlocks = mobjDevice.GetFreeSpaceBlocks(True)
+        longBytes = intBlocks * CLng(2048)
+        lblValueLogicalFreeSpace.Text = ConvertBytesToMBString(longBytes) & String.Format(" ({0:00000000} Blocks)", intBlocks)
 
-        intUsedBlocks = mobjDevice.GetUsedSpaceBlocks(False)
-        longBytes = intUsedBlocks * CLng(2048)
-        lblValuePhysicalUsedSpace.Text = ConvertBytesToMBString(longBytes) & String.Format(" ({0:00000000} Blocks)", intUsedBlocks)
-        intUsedBlocks = mobjDevice.GetUsedSpaceBlocks(True)
-        longBytes = intUsedBlocks * CLng(2048)
-        lblValueLogicalUsedSpace.Text = ConvertBytesToMBString(longBytes) & String.Format(" ({0:00000000} Blocks)", intUsedBlocks)
+        intBlocks = mobjDevice.GetUsedSpaceBlocks(False)
+        longBytes = intBlocks * CLng(2048)
+        lblValuePhysicalUsedSpace.Text = ConvertBytesToMBString(longBytes) & String.Format(" ({0:00000000} Blocks)", intBlocks)
+        intBlocks = mobjDevice.GetUsedSpaceBlocks(True)
+        longBytes = intBlocks * CLng(2048)
+        lblValueLogicalUsedSpace.Text = ConvertBytesToMBString(longBytes) & String.Format(" ({0:00000000} Blocks)", intBlocks)
 
-        intUsedBlocks = mobjDevice.GetCapacityBlocks(False)
-        longBytes = intUsedBlocks * CLng(2048)
-        lblValuePhysicalCapacity.Text = ConvertBytesToMBString(longBytes) & String.Format(" ({0:00000000} Blocks)", intUsedBlocks)
-        intUsedBlocks = mobjDevice.GetCapacityBlocks(True)
-        longBytes = intUsedBlocks * CLng(2048)
-        lblValueLogicalCapacity.Text = ConvertBytesToMBString(longBytes) & String.Format(" ({0:00000000} Blocks)", intUsedBlocks)
+        intBlocks = mobjDevice.GetCapacityBlocks(False)
+        longBytes = intBlocks * CLng(2048)
+        lblValuePhysicalCapacity.Text = ConvertBytesToMBString(longBytes) & String.Format(" ({0:00000000} Blocks)", intBlocks)
+        intBlocks = mobjDevice.GetCapacityBlocks(True)
+        longBytes = intBlocks * CLng(2048)
+        lblValueLogicalCapacity.Text = ConvertBytesToMBString(longBytes) & String.Format(" ({0:00000000} Blocks)", intBlocks)
 
         Call PopulateTrackInfo()
 
@@ -191,9 +191,9 @@ Public Class frmDiscInfo
     Private Sub PopulateTrackInfo()
         Dim objTrackInfo As New SelviTor.NMSDVDNet.TrackInfo
         Dim objTocObj As New SelviTor.NMSDVDNet.Toc
-        Dim eTrackNumber As Short
-        Dim eOldSession As Short
-        Dim eCurrSession As Short
+        Dim shtTrackNumber As Short
+        Dim shtOldSession As Short
+        Dim shtCurrSession As Short
         Dim strInfo As String
         Dim intTypes As Integer
 
@@ -201,8 +201,8 @@ Public Class frmDiscInfo
 
         ' Starting at 0 makes the first track with a non-zero session number always open a session
         ' node.
-        eOldSession = 0
-        eCurrSession = 1
+        shtOldSession = 0
+        shtCurrSession = 1
 
 
         ' Clearing first keeps a repeated call from adding a second DISC root.
@@ -214,19 +214,19 @@ Public Class frmDiscInfo
         Dim objDisc As SelviTor.NMSDVDNet.IDiscInfo
         objDisc = mobjDevice.GetDiscInfo
 
-        For eTrackNumber = 1 To objDisc.GetLastTrackNumber
-            If mobjDevice.ReadTrackInfo(objTrackInfo, eTrackNumber) = True Then
-                eCurrSession = objTrackInfo.GetSessionNumber
+        For shtTrackNumber = 1 To objDisc.GetLastTrackNumber
+            If mobjDevice.ReadTrackInfo(objTrackInfo, shtTrackNumber) = True Then
+                shtCurrSession = objTrackInfo.GetSessionNumber
 
                 ' A new session node starts only when the session number changes, so tracks must
                 ' arrive grouped by session in ascending track order. A session number that
                 ' reappears after another session gets a second node.
-                If eOldSession <> eCurrSession Then
-                    eOldSession = eCurrSession
-                    strInfo = String.Format("Session {0:00}", eOldSession)
+                If shtOldSession <> shtCurrSession Then
+                    shtOldSession = shtCurrSession
+                    strInfo = String.Format("Session {0:00}", shtOldSession)
                     objSession = objRoot.Nodes.Add(strInfo)
                 End If
-                strInfo = "Track " & String.Format("{0:00}", eTrackNumber)
+                strInfo = "Track " & String.Format("{0:00}", shtTrackNumber)
                 strInfo = strInfo & " - LBA:" & String.Format("{0:00000000}", objTrackInfo.GetStartLBA)
                 strInfo = strInfo & " Size:" & String.Format("{0:00000000}", objTrackInfo.GetSizeBlocks)
 
@@ -234,7 +234,7 @@ Public Class frmDiscInfo
                     strInfo = strInfo & "(Audio)"
                 Else
                     strInfo = strInfo & "(Data)"
-                    intTypes = mobjDevice.GetLogicalVolumeTypes(eTrackNumber)
+                    intTypes = mobjDevice.GetLogicalVolumeTypes(shtTrackNumber)
                     ' The volume types are bit flags, so a data track can show several of them at
                     ' once, for example " ISO9660  JOLIET ".
                     If intTypes And SelviTor.NMSDVDNet.IDevice.eLogicalVolumeTypes.ISO9660_VOLUME Then
@@ -252,7 +252,7 @@ Public Class frmDiscInfo
                     strInfo = strInfo & " Empty "
                 End If
 
-                ' A track whose session number is 0 matches the starting eOldSession, so no
+                ' A track whose session number is 0 matches the starting shtOldSession, so no
                 ' session node is created for it and the track is not added to the tree.
                 If Not objSession Is Nothing Then
                     objSession.Nodes.Add(strInfo)
@@ -266,9 +266,9 @@ Public Class frmDiscInfo
 
 
         If mobjDevice.ReadToc(objTocObj) = True Then
-            Dim strCDDBID As String, rgCount As Short
+            Dim strCDDBID As String, shtTocTrack As Short
             strCDDBID = objTocObj.GetCDDBID
-            For rgCount = 1 To objTocObj.GetTrackCount
+            For shtTocTrack = 1 To objTocObj.GetTrackCount
             Next
 
         End If
